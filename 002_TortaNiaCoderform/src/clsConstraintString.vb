@@ -1,0 +1,176 @@
+Imports System
+Imports System.Windows.Forms
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' Validates text in one of three ways: a length range, a regex pattern, or a caller-supplied
+''' delegate.
+''' </summary>
+Public Class clsConstraintString
+    Inherits clsConstraint
+
+    'General class to incorp all the string constraints
+
+    Private mstrPattern As String
+    Private mfunValidate As blnValidateString
+
+    Public Delegate Function blnValidateString(ByVal strValue As String) As Boolean
+
+    ''' <summary>
+    ''' With the default maximum only a minimum applies: New(3) accepts "abc" and anything longer.
+    ''' </summary>
+    Public Sub New(ByVal vintMinLength As Integer, _
+                    Optional ByVal vintMaxLength As Integer = Int32.MaxValue, _
+                    Optional ByVal vstrMessage As String = "<DefaultMessage>", _
+                    Optional ByVal vblnInvert As Boolean = False)
+
+        Try
+            mdblMin = vintMinLength
+            mdblMax = vintMaxLength
+            mblnInvert = vblnInvert
+
+            If vstrMessage = mstrDEFAULT_MESSAGE Then
+                vstrMessage = strRes("MSG_CONSTRAINT_STRING_RANGE", mdblMin, mdblMax)
+            End If
+            strMessage = vstrMessage
+
+            mfunValidate = AddressOf blnValidateStringLength
+        Catch exc As Exception
+            Throw
+        End Try
+    End Sub
+
+    Public Sub New(ByVal venmConstraintType As enmCONSTRAINT_STRING)
+        Try
+            Select Case venmConstraintType
+                Case enmCONSTRAINT_STRING.TELEPHONE_INTL
+                    strMessage = strRes("MSG_CONSTRAINT_TELEPHONE_INTL")
+                    ' Optional leading +, then at least five digits, spaces or parentheses, with
+                    ' surrounding spaces allowed.
+                    mstrPattern = "^\s*\+?[\d\s()]{5,}\s*$"
+
+                Case enmCONSTRAINT_STRING.TELEPHONE_US
+                    strMessage = strRes("MSG_CONSTRAINT_TELEPHONE_US")
+                    ' Optional leading 1, an area code with or without parentheses, and dashes or
+                    ' spaces as separators, e.g. "(555) 123-4567".
+                    mstrPattern = "^1?\s*-?\s*(\d{3}|\(\s*\d{3}\s*\))\s*-?\s*\d{3}\s*-?\s*\d{4}$"
+
+                Case enmCONSTRAINT_STRING.EMAIL_WEAK
+                    strMessage = strRes("MSG_CONSTRAINT_EMAIL_WEAK")
+                    mstrPattern = "^\s*.+@.+\..+\s*$"
+
+                Case enmCONSTRAINT_STRING.EMAIL_STRONG
+                    strMessage = strRes("MSG_CONSTRAINT_EMAIL_STRONG")
+                    mstrPattern = "^([\w-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|" & _
+                                    "(([\w-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)$"
+
+                Case enmCONSTRAINT_STRING.POSTCODE_UK
+                    strMessage = strRes("MSG_CONSTRAINT_POSTCODE_UK")
+                    ' Matching is case-sensitive, so postcodes must be in upper case.
+                    mstrPattern = "^(([A-Z]{1,2}\d{1,2})|([A-Z]{1,2}\d[A-Z]))\s?\d[ABDEFGHJLNPQRSTUWXYZ]{2}$"
+
+                Case enmCONSTRAINT_STRING.ALPHA
+                    strMessage = strRes("MSG_CONSTRAINT_ALPHA")
+                    ' The * quantifier lets an empty string pass.
+                    mstrPattern = "^[a-zA-Z ]*$"
+
+                Case enmCONSTRAINT_STRING.NUMERIC
+                    strMessage = strRes("MSG_CONSTRAINT_NUMERIC")
+                    mstrPattern = "^([+-]{0,1}[\d].{0,1}[\d]+)*$"
+
+                Case enmCONSTRAINT_STRING.ALPHANUMERIC
+                    strMessage = strRes("MSG_CONSTRAINT_ALPHANUMERIC")
+                    mstrPattern = "^\w+$"
+
+                Case enmCONSTRAINT_STRING.ZIPCODE
+                    strMessage = strRes("MSG_CONSTRAINT_ZIPCODE")
+                    mstrPattern = "^\d{5}-\d{4}|\d{5}$"
+
+                Case enmCONSTRAINT_STRING.USERNAME_WEAK
+                    strMessage = strRes("MSG_CONSTRAINT_USERNAME_WEAK")
+                    ' Between 6 and 16 ASCII letters; digits and other characters fail.
+                    mstrPattern = "^[a-zA-Z]{6,16}$"
+
+                Case enmCONSTRAINT_STRING.PASSWORD_WEAK
+                    strMessage = strRes("MSG_CONSTRAINT_PASSWORD_WEAK")
+                    ' Between 6 and 16 characters, none of them whitespace.
+                    mstrPattern = "^[^\s]{6,16}$"
+
+                Case enmCONSTRAINT_STRING.URL
+                    strMessage = strRes("MSG_CONSTRAINT_URL")
+                    mstrPattern = "(http://)*([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?"
+
+            End Select
+
+            ' Every predefined type is checked by its regex pattern.
+            mfunValidate = AddressOf blnValidatePattern
+        Catch exc As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The pattern is used as given. Regex.Match succeeds on a match anywhere in the text unless
+    ''' the pattern anchors itself with ^ and $.
+    ''' </summary>
+    Public Sub New(ByVal vstrPattern As String, Optional ByVal vstrMessage As String = "<DefaultMessage>")
+        Try
+            strMessage = vstrMessage
+            mstrPattern = vstrPattern
+            mfunValidate = AddressOf blnValidatePattern
+        Catch exc As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Inversion is not applied to a delegate result.
+    ''' </summary>
+    Public Sub New(ByVal vblnDelegateValidate As blnValidateString, Optional ByVal vstrMessage As String = "<DefaultMessage>")
+        Try
+            strMessage = vstrMessage
+            mfunValidate = vblnDelegateValidate
+        Catch exc As Exception
+            Throw
+        End Try
+    End Sub
+
+    '******************************************************************************************
+    'CONSTRAINT VALIDATION
+    '******************************************************************************************
+    Protected Friend Overrides Function blnIsValid(ByVal vobjValue As Object) As Boolean
+        Try
+            Dim strValue As String = CStr(vobjValue)
+            Return mfunValidate(strValue)     'call the corresponding validation method
+        Catch exc As Exception
+            Throw
+        End Try
+    End Function
+
+    Private Function blnValidateStringLength(ByVal vstrValue As String) As Boolean
+        'The pattern is used to store the length range for string length
+        Try
+            ' Bounds are inclusive, and Len(Nothing) is 0. With bounds 2 to 4, "abc" passes and
+            ' "abcde" fails, or the reverse when inverted.
+            If Len(vstrValue) < mdblMin OrElse Len(vstrValue) > mdblMax Then
+                Return mblnInvert
+            Else
+                Return Not mblnInvert
+            End If
+        Catch exc As Exception
+            Throw
+        End Try
+    End Function
+
+    Private Function blnValidatePattern(ByVal vstrValue As String) As Boolean
+        Try
+            If CBool(Regex.Match(vstrValue, mstrPattern).Success) Then
+                Return Not mblnInvert
+            Else
+                Return mblnInvert
+            End If
+        Catch exc As Exception
+            Throw
+        End Try
+    End Function
+End Class

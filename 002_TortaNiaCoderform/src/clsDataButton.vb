@@ -1,0 +1,131 @@
+Option Strict On
+Option Explicit On
+Public Class clsDataButton
+    Inherits clsUDType
+    Private WithEvents mobjPortedButtonControl As IPortedButtonControl
+
+
+    Public Property objCommandData() As clsDataControl
+    Public Property objValidatedControl() As clsDataControl
+
+
+    Public Overrides Property objPortedControl() As IPortedControl
+        Get
+            Return objPortedButtonControl
+        End Get
+        Set(ByVal Value As IPortedControl)
+            ' The ported control cannot be replaced through this base property; assign
+            ' objPortedButtonControl instead.
+            Throw New InvalidOperationException(strErr(enmErrSet.ERR_NOT_IMPLEMENTED_PROPERTY_SET, strTag, ""))
+        End Set
+    End Property
+
+
+    Public Property objPortedButtonControl() As IPortedButtonControl
+        Get
+            Return mobjPortedButtonControl
+        End Get
+        Set(ByVal value As IPortedButtonControl)
+            mobjPortedButtonControl = value
+        End Set
+    End Property
+
+    Public Sub New(ByVal vstrCaption As String)
+        MyBase.New(vstrCaption, vstrCaption, Nothing, enmDataBindingType.UserBinding)
+        CommonNew(strCaption, False, strTag, 8, 1, Nothing, Nothing, enmButton.WindowsButton)
+    End Sub
+
+
+    ''' <summary>
+    ''' "&lt;vstrCaption&gt;" marks that no tag was given, and CommonNew then uses the caption.
+    ''' MyBase.New still receives the marker text before strTag is overwritten.
+    ''' </summary>
+    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vsglDataWidth As Integer = 8, Optional ByVal vsglDataHeight As Integer = 1, Optional ByVal vobjCommandData As clsDataControl = Nothing, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
+        MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
+        CommonNew(strCaption, vblnAddPad, strTag, vsglDataWidth, vsglDataHeight, Nothing, vobjCommandData, venmVisualType)
+    End Sub
+
+    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, Optional ByVal vsglDataWidth As Integer = 8, Optional ByVal vsglDataHeight As Integer = 1, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
+        MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
+        CommonNew(strCaption, vblnAddPad, strTag, vsglDataWidth, vsglDataHeight, vdlgHandler, Nothing, venmVisualType)
+    End Sub
+
+    Public Sub AddClickHandler(ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler)
+        Try
+            ' Adding the same handler twice registers it twice, so it runs twice per click.
+            AddHandler evtCommandClicked, vdlgHandler
+            If mcolHandlers Is Nothing Then
+                mcolHandlers = New Collection
+            End If
+            mcolHandlers.Add(vdlgHandler)
+        Catch excep As Exception
+            Throw
+        End Try
+    End Sub
+
+    Private Sub CommonNew(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vsglDataWidth As Integer, ByVal vsglDataHeight As Integer, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, ByVal vobjCommandData As clsDataControl, ByVal venmVisualType As enmButton)
+        Try
+            If vstrTag = "<vstrCaption>" Then
+                vstrTag = vstrCaption
+            End If
+            strTag = vstrTag
+            strCaption = vstrCaption
+            Select Case venmVisualType
+                Case Is = enmButton.WindowsButton
+                    ' Only WindowsButton creates a ported control here; for any other type
+                    ' objPortedButtonControl stays as it was.
+                    objPortedButtonControl = New clsPortedButton(vstrCaption, vstrTag)
+            End Select
+            ' Custom buttons skip value and size setup. Otherwise sizes default to 8 by 1 and are
+            ' capped at 200 by 20.
+            If venmVisualType <> enmButton.Custom Then
+                objValue = strCaption
+                sglDataWidth = CSng(vsglDataWidth)
+                sglDataHeight = CSng(vsglDataHeight)
+                sglDataWidthMax = 200
+                sglDataHeightMax = 20
+            End If
+            If vblnAddPad = True Then
+                ctlVisual.intLeftPad = 10
+                ctlVisual.intRightPad = 0
+                ctlVisual.intTopPad = 10
+                ctlVisual.intBottomPad = 0
+            End If
+
+            If vdlgHandler IsNot Nothing Then
+                ' Runs only during construction, so a new collection loses nothing.
+                Me.mcolHandlers = New Collection
+                AddHandler evtCommandClicked, vdlgHandler
+                Me.mcolHandlers.Add(vdlgHandler)
+            End If
+            objCommandData = vobjCommandData
+        Catch excep As Exception
+            Throw
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Incoming sender and args are ignored; the event is re-raised with this button, strTag and
+    ''' objCommandData. The click is dropped when the validated control's check returns False.
+    ''' </summary>
+    Protected Friend Overloads Overrides Sub onCommandClicked(ByVal vobjSender As Object, ByVal vobjCommandEventArgs As clsCommandClickedEventArgs)
+        Dim blnDoTheDuty As Boolean
+        If Me.objValidatedControl IsNot Nothing Then
+            blnDoTheDuty = Me.objValidatedControl.blnDoDuty(enmDutyBinding.CommandClicked, False, strTag)
+        Else
+            blnDoTheDuty = True
+        End If
+        If blnDoTheDuty = True Then
+            MyBase.onCommandClicked(Me, New clsCommandClickedEventArgs(strTag, objCommandData))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Assigning objPortedButtonControl rewires this handler through WithEvents, so a replaced
+    ''' control's clicks stop arriving here.
+    ''' </summary>
+    Private Sub onClicked() Handles mobjPortedButtonControl.evtClicked
+        Dim objCommand As New clsCommandClickedEventArgs(strTag, objCommandData)
+        onCommandClicked(Me, objCommand)
+    End Sub
+End Class
