@@ -62,7 +62,7 @@ Friend Class clsPortedRadioChoice
         End Set
   End Property
 
-  Friend Property astrGamut() As String()
+  Friend Property astrGamut() As String() Implements IPortedStringListControl.astrGamut
     Get
       Return mstrGamut
     End Get

@@ -17,6 +17,7 @@ Public Enum enmPositionSet
     RightLower = 10
     RightMiddle = 11
     RightUpper = 12
+    Left = LeftMiddle
 End Enum
 
 ''' <summary>

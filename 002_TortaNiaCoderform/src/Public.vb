@@ -66,11 +66,6 @@ Option Explicit On
        FixedPoint = 3
    End Enum
 
-   Friend Enum enmActOn
-       Pass = 1
-       ActionDependent = 2
-   End Enum
-
    Public Enum enmDutyAction
        SetState
        SaveData
@@ -85,28 +80,3 @@ Public Enum enmControlCodeLocationSet
 	RightBottom = 4
    End Enum
 
-   ''' <summary>
-   ''' Values follow declaration order from 0. ERR_UNKNOWN is 0 and falls to the "Unknown error."
-   ''' branch of strDescription.
-   ''' </summary>
-   Friend Enum enmErrSet
-       ERR_UNKNOWN
-       ERR_INVALID_CONSTRAINT_STRING
-       ERR_TWIN_CONDITION_MISSING
-       ERR_NOT_IMPLEMENTED_INTEGER
-       ERR_NOT_IMPLEMENTED_INTEGER_SELECTION
-       ERR_NOT_IMPLEMENTED_STRING
-       ERR_NOT_IMPLEMENTED_STRING_LIST
-       ERR_NOT_IMPLEMENTED_BOOLEAN
-       ERR_NOT_IMPLEMENTED_DOUBLE
-       ERR_NOT_IMPLEMENTED_DATE
-       ERR_NOT_IMPLEMENTED_GAMUT
-       ERR_NOT_IMPLEMENTED_PROPERTY_GET
-       ERR_NOT_IMPLEMENTED_PROPERTY_SET
-       ERR_DATA_CONTROL_NOT_FOUND
-       ERR_DATA_CONTROL_NOT_UDTYPE
-       ERR_MAIN_MENU_ADDED_TO_CONTROL
-       ERR_DATA_CONTAINER_FULL_CAPACITY
-       ERR_DATA_CONTROL_DIFFERENT_CONTAINERS
-       ERR_DATA_CONTROL_NOT_STATIC
-   End Enum

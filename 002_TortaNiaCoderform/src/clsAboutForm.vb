@@ -13,6 +13,12 @@ Partial Public Class clsAboutForm
     Dim mstrText As String
     Dim mstrFooterText As String
 
+    Private mobjImage As clsUDBitmap
+    Private mobjText As clsUDString
+    Private mobjDesc As clsUDString
+    Private mobjApp As clsUDString
+    Private mobjFooter As clsUDString
+
 #End Region 'FIELDS
 
 

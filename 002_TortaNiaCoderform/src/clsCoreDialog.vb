@@ -2,6 +2,7 @@ Partial Public Class clsCoreDialog
     Inherits clsDataForm
 
     Private mobjDataBlockList As clsDataBlockList  
+    Private mobjUDString As clsUDString
 
     Private Const vstrTAG As String = "_CoreDialog"
 

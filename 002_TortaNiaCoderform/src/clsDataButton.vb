@@ -3,6 +3,7 @@ Option Explicit On
 Public Class clsDataButton
     Inherits clsUDType
     Private WithEvents mobjPortedButtonControl As IPortedButtonControl
+    Private mcolHandlers As Collection
 
 
     Public Property objCommandData() As clsDataControl

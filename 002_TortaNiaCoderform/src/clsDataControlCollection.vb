@@ -9,7 +9,7 @@ Public Class clsDataControlCollection
     Private mstrKeys As String
 
 #Region " Properties "
-    Default Protected Friend Overridable ReadOnly Property objDataControl(ByVal vstrKey As String) As TortaNia.Coderform.clsDataControl
+    Default Protected Friend Overridable ReadOnly Property Item(ByVal vstrKey As String) As TortaNia.Coderform.clsDataControl
         Get
             Dim objItem As clsDataControl
 
@@ -23,7 +23,7 @@ Public Class clsDataControlCollection
         End Get
     End Property
 
-    Default Protected Friend Overridable ReadOnly Property objDataControl(ByVal vintIndex As Integer) As clsDataControl
+    Default Protected Friend Overridable ReadOnly Property Item(ByVal vintIndex As Integer) As clsDataControl
         Get
             Return CType(InnerList.Item(vintIndex), clsDataControl)
         End Get

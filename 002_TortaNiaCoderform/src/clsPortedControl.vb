@@ -24,7 +24,7 @@ Friend MustInherit Class clsPortedControl
     Private msglDataHeight As Single 'Height of the control in string lines
     Private msglDataHeightMax As Single
 
-    Public Overridable Property sglDataWidth() As Single
+    Public Overridable Property sglDataWidth() As Single Implements IPortedControl.sglDataWidth
         Get
             Return msglDataWidth
         End Get
@@ -33,7 +33,7 @@ Friend MustInherit Class clsPortedControl
         End Set
     End Property
 
-    Public Overridable Property sglDataWidthMax() As Single
+    Public Overridable Property sglDataWidthMax() As Single Implements IPortedControl.sglDataWidthMax
         Get
             Return msglDataWidthMax
         End Get
@@ -42,7 +42,7 @@ Friend MustInherit Class clsPortedControl
         End Set
     End Property
 
-    Public Overridable Property sglDataHeight() As Single
+    Public Overridable Property sglDataHeight() As Single Implements IPortedControl.sglDataHeight
         Get
             Return msglDataHeight
         End Get
@@ -51,7 +51,7 @@ Friend MustInherit Class clsPortedControl
         End Set
     End Property
 
-    Public Property sglDataHeightMax() As Single
+    Public Property sglDataHeightMax() As Single Implements IPortedControl.sglDataHeightMax
         Get
             Return msglDataHeightMax
         End Get
@@ -61,13 +61,13 @@ Friend MustInherit Class clsPortedControl
     End Property
 
 
-    Public Overridable WriteOnly Property intTabIndex() As Integer
+    Public Overridable WriteOnly Property intTabIndex() As Integer Implements IPortedControl.intTabIndex
         Set(ByVal Value As Integer)
 
         End Set
     End Property
 
-    Public Overridable Property strCaption() As String
+    Public Overridable Property strCaption() As String Implements IPortedControl.strCaption
         Get
             Return mstrCaption
         End Get
@@ -76,10 +76,10 @@ Friend MustInherit Class clsPortedControl
         End Set
     End Property
 
-    Protected Friend MustOverride Property objValue() As Object
-    Protected Friend MustOverride Function ctlGenerateControl() As Control
+    Protected Friend MustOverride Property objValue() As Object Implements IPortedControl.objValue
+    Protected Friend MustOverride Function ctlGenerateControl() As Control Implements IPortedControl.ctlGenerateControl
 
-    Public ReadOnly Property ctlWindowsControl() As Control
+    Public ReadOnly Property ctlWindowsControl() As Control Implements IPortedControl.ctlWindowsControl
         Get
             Return mctlWindowsControl
         End Get

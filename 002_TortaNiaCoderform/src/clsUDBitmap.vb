@@ -7,6 +7,8 @@ Partial Public Class clsUDBitmap
 
 #Region " Properties and fields "
 
+    Private mobjPortedBitmapControl As IPortedBitmapControl
+
     ''' <summary>
     ''' This reads and writes through the control. For Custom the control is Nothing, and this
     ''' property then has no control to use.

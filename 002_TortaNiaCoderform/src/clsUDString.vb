@@ -6,6 +6,8 @@ Partial Public Class clsUDString
 
 #Region " Properties and fields "
 
+    Private mobjPortedStringControl As IPortedStringControl
+
     Public Overrides Property strValue() As String
         Get
             ' CStr of Nothing gives Nothing, not an empty string.

@@ -12,4 +12,5 @@ Public Enum enmBorderStyle
     TitleBar = 4
     GradientBar = 5
     Tab = 6
+    Flat = FixedSingle
 End Enum

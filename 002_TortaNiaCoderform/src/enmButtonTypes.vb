@@ -16,5 +16,8 @@ Public Enum enmButtonTypes
     OKReturnCancel = 6
     OKCancelEscape = 9
     OKReturnCancelEscape = 10
+    Close = 16
+    Minimize = 32
+    ExpandCollapse = 64
 
 End Enum

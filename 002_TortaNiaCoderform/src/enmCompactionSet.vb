@@ -13,4 +13,9 @@ Public Enum enmCompactionSet
     Regular = 3
     Dispersed = 4
     VeryDispersed = 5
+    ''' <summary>
+    ''' Neither margins nor pads, or both at the regular level.
+    ''' </summary>
+    Neither = None
+    Both = Regular
 End Enum

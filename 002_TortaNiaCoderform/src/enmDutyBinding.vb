@@ -14,4 +14,18 @@ Public Enum enmDutyBinding
     DataValidating = 16     '- 00010000
     ReturnPressed = 32     '- 00100000
     Validation = 64     '- 01000000
+    ''' <summary>
+    ''' The names the callers use. Most name a moment above; CommandClicked is a validation whose
+    ''' hot tag is the button's tag, Exit marks a duty whose failure blocks the commit.
+    ''' </summary>
+    Format = Creation
+    Scroll = Display
+    CheckDataChanged = DataChanged
+    CheckFocusMessage = DataEntered
+    ValidateControl = DataValidating
+    CheckClickMessage = ReturnPressed
+    Validate = Validation
+    CommandClicked = Validation
+    CheckActivateMessage = 128     '- 10000000
+    [Exit] = 256
 End Enum

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Every code has an explicit value, and the values run without gaps from 0 to 28 across all
-''' headings. A new code can take 29 without changing existing numbers, and moving a member
+''' Every code has an explicit value, and the values run without gaps from 0 to 32 across all
+''' headings. A new code can take 33 without changing existing numbers, and moving a member
 ''' between headings leaves its number unchanged.
 ''' </summary>
 Public Enum enmErrSet
@@ -64,5 +64,10 @@ Public Enum enmErrSet
     ERR_RESOURCE_NOT_FOUND = 27
 
     ERR_USER_POD_NOT_SET = 28
+
+    ERR_UNKNOWN = 29
+    ERR_INVALID_CONSTRAINT_STRING = 30
+    ERR_TWIN_CONDITION_MISSING = 31
+    ERR_DATA_CONTAINER_FULL_CAPACITY = 32
 
 End Enum

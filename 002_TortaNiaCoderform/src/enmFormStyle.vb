@@ -11,4 +11,5 @@ Public Enum enmFormStyle
     OptionsDialog = 1
     FixedForm = 2
     Sizeable = 3
+    MDIParent = 4
 End Enum

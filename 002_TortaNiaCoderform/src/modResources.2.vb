@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On 
 
-Module modResources
+Partial Module modResources
     Private Function strDescription _
         (ByVal venmErrSet As enmErrSet, ByVal vlngNumber As Long) _
         As String
@@ -55,11 +55,6 @@ Module modResources
     Friend Function strErr(ByVal venmErrSet As enmErrSet) As String
         ' No transfer text, so the message ends in the carriage return.
         Return strErr(venmErrSet, 0, "")
-    End Function
-
-    Friend Function strErr(ByVal venmErrSet As enmErrSet, ByVal vstrTransfer As String, Optional ByVal vstrSource As String = "") As String
-        ' Transfer and source are joined with no separator.
-        Return strErr(venmErrSet, 0, vstrTransfer & vstrSource)
     End Function
 
     Friend Function strErr(ByVal venmErrSet As enmErrSet, ByVal vlngNumber As Long, ByVal vstrTransfer As String) As String

@@ -6,7 +6,7 @@ Imports System.Reflection
 Imports System.Resources
 Imports System.Threading
 
-Public Module modResources
+Partial Public Module modResources
 
   ''' <summary>
   ''' Does not throw. Any failure returns gstrERR_FATAL_UNEXPECTED naming this routine.
