@@ -24,6 +24,9 @@ Partial Public Module modResources
       ' call lands in the fallback below.
       Select Case venmErr
 
+        Case enmErrSet.ERR_NOT_IMPLEMENTED_PROPERTY_GET
+          strRawResource = "ERR_NOT_IMPLEMENTED_PROPERTY_GET"
+
         Case enmErrSet.ERR_NOT_IMPLEMENTED_PROPERTY_SET
           strRawResource = "ERR_NOT_IMPLEMENTED_PROPERTY_SET"
 
