@@ -3,9 +3,63 @@ Public Class ResourceTests
     Inherits clsFormTestBase
 
     <Fact>
-    Public Sub ManagerSetsUpPodAndResources()
-        Assert.IsType(Of clsCorePod)(mobjManager.objCorePod)
-        Assert.Equal("OK", strRes("OK"))
+    Public Sub ManagerAppliesPaletteAndSetsUpResourcesAndPod()
+        Using objManager As New clsCoderFormManager(enmMenuStyleSet.Greens)
+            Assert.Equal(Color.LightGreen, gcolMenuSelected)
+            Assert.Equal(Color.WhiteSmoke, gcolMenuBackground)
+            Assert.Equal("Cancel", strRes("Cancel"))
+            Assert.Same(gobjCorePod, objManager.objCorePod)
+            Dim objGraphics As Graphics = ggphGraphics
+            objManager.Dispose()
+            Assert.Throws(Of ArgumentException)(Function() objGraphics.DpiX)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManagerRefusesAnyKey()
+        Dim exError = Assert.Throws(Of InvalidOperationException)(
+            Function() New clsCoderFormManager(enmMenuStyleSet.Standard, False, "ANY-KEY"))
+        Assert.Equal("The key has the wrong format.", exError.Message)
+    End Sub
+
+    <Fact>
+    Public Sub CorePodLoadsEveryImageAndIcon()
+        Dim objPod As clsCorePod = mobjManager.objCorePod
+        Assert.Equal(16, objPod.bmpBitmap(enmLib.save_disk).Width)
+        Assert.Equal(16, objPod.icoIcon(enmMenuIcon.save).Width)
+        For Each enmImage As enmLib In [Enum].GetValues(GetType(enmLib))
+            If enmImage <> enmLib.Undefined Then Assert.NotNull(objPod.bmpBitmap(enmImage))
+        Next
+        For Each enmIcon As enmMenuIcon In [Enum].GetValues(GetType(enmMenuIcon))
+            If enmIcon <> enmMenuIcon.Undefined Then Assert.NotNull(objPod.icoIcon(enmIcon))
+        Next
+        Assert.Null(objPod.bmpBitmap(enmLib.Undefined))
+    End Sub
+
+    <Fact>
+    Public Sub CorePodMissingImageGivesErrorText()
+        Dim objPod As clsCorePod = mobjManager.objCorePod
+        Dim exBitmap = Assert.Throws(Of ArgumentException)(Function() objPod.bmpBitmap("no_such_image", GetType(enmLib)))
+        Assert.StartsWith("Cannot open embedded file no_such_image." & vbCrLf, exBitmap.Message)
+        Dim exIcon = Assert.Throws(Of ArgumentException)(Function() objPod.icoIcon("no_such_icon", GetType(clsCorePod)))
+        Assert.StartsWith("Cannot open embedded file no_such_icon." & vbCrLf, exIcon.Message)
+    End Sub
+
+    <Fact>
+    Public Sub ErrorTextsFillTheirParameters()
+        Assert.Equal("Data control not found: Name", strErr(enmErrSet.ERR_DATA_CONTROL_NOT_FOUND, "Name", ""))
+        Assert.Equal("Cannot open embedded file a." & vbCrLf & "b", strErr(enmErrSet.ERR_CANNOT_OPEN_EMBEDDED_FILE, "a", "b"))
+        ' Every code that strErr looks up has its text; none falls to the fallback.
+        For intCode As Integer = enmErrSet.ERR_NOT_IMPLEMENTED_PROPERTY_GET To enmErrSet.ERR_USER_POD_NOT_SET
+            Assert.DoesNotContain("Unexpected error", strErr(CType(intCode, enmErrSet), "x", "y"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub StringResourcesFillTwoParametersAndRefuseMissingKeys()
+        Assert.Equal("Enter a whole number from 1 to 5.", strRes("MSG_CONSTRAINT_INTEGER_RANGE", "1", "5", "9"))
+        Dim exError = Assert.Throws(Of DataException)(Function() strRes("NO_SUCH_KEY"))
+        Assert.Equal("Resource not found: NO_SUCH_KEY", exError.Message)
     End Sub
 
 End Class
