@@ -117,7 +117,7 @@ Public Class clsCoreForm
                             ' The icon is looked up by the same position index, so the enmMenuIcon
                             ' fields must be in the order the pod numbers its icons.
                             Dim objIco As System.Drawing.Icon = vobjPod.icoIcon(intVal)
-                            objBMP = New clsUDBitmap(objIco.ToBitmap, objFld.Name, "<vstrCaption>", enmImage.Custom)
+                            objBMP = New clsUDBitmap(objIco.ToBitmap, objFld.Name, "<vstrCaption>", enmImage.Bitmap)
                             .AddDataControl(objBMP, True)
                         End If
                         ' The counter moves on even for skipped fields, so later icons stay
