@@ -196,9 +196,9 @@ Friend Class clsPortedLabel
             End If
 
             lblLabel.Width = lngWidth
-            ' The height is the font height times the number of lines. For example, a 13-pixel
-            ' font and 3 lines give 39.
-            lblLabel.Height = CInt(lblLabel.Font.Height * Me.sglDataHeight)
+            ' The height is the font height plus 3, times the number of lines: Mono's Label draws
+            ' no line that does not fit whole. For example, a 13-pixel font and 3 lines give 48.
+            lblLabel.Height = CInt((lblLabel.Font.Height + 3) * Me.sglDataHeight)
             Return lblLabel
         Catch ex As Exception
             Throw
