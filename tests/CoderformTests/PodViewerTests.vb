@@ -6,35 +6,11 @@ Imports PodViewer
 Public Class PodViewerTests
     Inherits clsFormTestBase
 
-    Private mexFailure As Exception
-
-    ''' <summary>
-    ''' Runs vdlgAction on the next window that opens, from the message loop. Form.ActiveForm stays
-    ''' Nothing under Xvfb without a window manager, so the window is taken from OpenForms. A
-    ''' failing action closes its window and is kept for RunPodViewer to throw.
-    ''' </summary>
-    Private Sub OnNextForm(ByVal vdlgAction As Action(Of Form))
-        Dim intOpen As Integer = Application.OpenForms.Count
-        Dim tmrTimer As New Timer With {.Interval = 50}
-        AddHandler tmrTimer.Tick, Sub()
-                                      If Application.OpenForms.Count <= intOpen Then Return
-                                      tmrTimer.Dispose()
-                                      Dim frmShown As Form = Application.OpenForms(intOpen)
-                                      Try
-                                          vdlgAction(frmShown)
-                                      Catch ex As Exception
-                                          If mexFailure Is Nothing Then mexFailure = ex
-                                          frmShown.Close()
-                                      End Try
-                                  End Sub
-        tmrTimer.Start()
-    End Sub
-
     ''' <summary>Starts PodViewer as its start command does, with vdlgAction on its first window.</summary>
     Private Sub RunPodViewer(ByVal vdlgAction As Action(Of Form))
         OnNextForm(vdlgAction)
         mdlMainStart.Main()
-        If mexFailure IsNot Nothing Then Throw New Exception("Action on the shown form failed", mexFailure)
+        ThrowFailure()
         Assert.Equal(0, Application.OpenForms.Count)
     End Sub
 

@@ -13,28 +13,42 @@ Public MustInherit Class clsFormTestBase
         mobjManager = New clsCoderFormManager
     End Sub
 
+    Protected mexFailure As Exception
+
     ''' <summary>
-    ''' Runs vdlgAction on the message loop once the form's window is up, then returns after
-    ''' Expose(True) has come back. The action must close the form.
+    ''' Runs vdlgAction on the next window that opens, from the message loop. Form.ActiveForm stays
+    ''' Nothing under Xvfb without a window manager, so the window is taken from OpenForms. A
+    ''' failing action closes its window and is kept in mexFailure.
     ''' </summary>
-    Protected Shared Sub ExposeModal(ByVal vobjForm As clsDataForm, ByVal vdlgAction As Action(Of Form))
+    Protected Sub OnNextForm(ByVal vdlgAction As Action(Of Form))
+        Dim intOpen As Integer = Application.OpenForms.Count
         Dim tmrTimer As New Timer With {.Interval = 50}
-        Dim exFailure As Exception = Nothing
         AddHandler tmrTimer.Tick, Sub()
-                                      Dim frmActive As Form = Form.ActiveForm
-                                      If frmActive Is Nothing Then Return
-                                      tmrTimer.Stop()
+                                      If Application.OpenForms.Count <= intOpen Then Return
+                                      tmrTimer.Dispose()
+                                      Dim frmShown As Form = Application.OpenForms(intOpen)
                                       Try
-                                          vdlgAction(frmActive)
+                                          vdlgAction(frmShown)
                                       Catch ex As Exception
-                                          exFailure = ex
-                                          frmActive.Close()
+                                          If mexFailure Is Nothing Then mexFailure = ex
+                                          frmShown.Close()
                                       End Try
                                   End Sub
         tmrTimer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Shows vobjForm modal with vdlgAction run on its window, and returns once Expose(True) has
+    ''' come back. The action must close the form.
+    ''' </summary>
+    Protected Sub ExposeModal(ByVal vobjForm As clsDataForm, ByVal vdlgAction As Action(Of Form))
+        OnNextForm(vdlgAction)
         vobjForm.Expose(True)
-        tmrTimer.Dispose()
-        If exFailure IsNot Nothing Then Throw New Exception("Action on the shown form failed", exFailure)
+        ThrowFailure()
+    End Sub
+
+    Protected Sub ThrowFailure()
+        If mexFailure IsNot Nothing Then Throw New Exception("Action on the shown form failed", mexFailure)
     End Sub
 
     ''' <summary>All controls under vctlRoot, depth first.</summary>
