@@ -14,7 +14,8 @@ Public Class clsDataForm
 
 	''' <summary>
 	''' Set by onClose after the first report, so later close paths (Closing event, Cancel, Close)
-	''' raise no second evtVisualClosed.
+	''' raise no second evtVisualClosed. Close reports before it closes the window, so the Closing
+	''' event that follows does not report an OK as cancelled.
 	''' </summary>
 	Private mblnClosed As Boolean
 	Private mblnCancelled As Boolean
@@ -190,8 +191,8 @@ Public Class clsDataForm
 			' dialog stays open and no close event is raised.
 			If blnDoDuty(enmDutyBinding.Validate, False) Then
 				Me.Bind(False)
-				mfrmVisualForm.Close()
 				Call onClose(False)
+				mfrmVisualForm.Close()
 			End If
 		Catch ex As Exception
 			Throw
