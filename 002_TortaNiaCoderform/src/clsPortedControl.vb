@@ -2,7 +2,7 @@ Option Strict On
 
 ''' <summary>
 ''' Base for every generated input. The Windows control in mctlWindowsControl supplies Enter,
-''' Validating and KeyDown, which are raised again as this class's own events.
+''' Validating, KeyDown and DoubleClick, which are raised again as this class's own events.
 ''' </summary>
 Friend MustInherit Class clsPortedControl
     Implements IPortedControl, IDisposable
@@ -193,6 +193,10 @@ Friend MustInherit Class clsPortedControl
         If vobjEventArgs.KeyCode = Keys.Return Then
             OnReturnPressed(vobjSender)
         End If
+    End Sub
+
+    Private Sub OnDoubleClick(ByVal vobjSender As Object, ByVal vobjEventArgs As EventArgs) Handles mctlWindowsControl.DoubleClick
+        RaiseEvent evtDataChosen(vobjSender, vobjEventArgs)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
