@@ -36,6 +36,7 @@ Friend Class clsPortedCheckbox
             '- Assign
             objValue = vobjValue
             strCaption = vstrCaption
+            mctlWindowsControl = chkCheckbox
 
         Catch e As Exception
             Throw
