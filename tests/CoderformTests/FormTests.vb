@@ -4,28 +4,6 @@ Imports System.Reflection
 Public Class FormTests
     Inherits clsFormTestBase
 
-    ''' <summary>ExposeModal finds the window through Form.ActiveForm, which stays Nothing under Xvfb
-    ''' without a window manager; this finds it through Application.OpenForms.</summary>
-    Private Shared Sub ExposeOn(ByVal vobjForm As clsDataForm, ByVal vdlgAction As Action(Of Form))
-        Dim tmrTimer As New Timer With {.Interval = 50}
-        Dim exFailure As Exception = Nothing
-        AddHandler tmrTimer.Tick, Sub()
-                                      If Application.OpenForms.Count = 0 Then Return
-                                      Dim frmShown As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-                                      tmrTimer.Stop()
-                                      Try
-                                          vdlgAction(frmShown)
-                                      Catch ex As Exception
-                                          exFailure = ex
-                                          frmShown.Close()
-                                      End Try
-                                  End Sub
-        tmrTimer.Start()
-        vobjForm.Expose(True)
-        tmrTimer.Dispose()
-        If exFailure IsNot Nothing Then Throw New Exception("Action on the shown form failed", exFailure)
-    End Sub
-
     ''' <summary>Raises a protected Windows Forms event method, as the user's key or mouse would.</summary>
     Private Shared Sub Raise(ByVal vctlControl As Control, ByVal vstrMethod As String, ByVal vobjArg As Object)
         vctlControl.GetType().GetMethod(vstrMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {vobjArg.GetType()}, Nothing).Invoke(vctlControl, {vobjArg})
@@ -61,7 +39,7 @@ Public Class FormTests
         objForm.objAddString("Name", "Ada", enmString.Textbox)
         objForm.objAddInteger("Age", 36, "Age")
         AddHandler objForm.evtVisualClosed, Sub(s, e) lstClosed.Add(e.blnCancelled)
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               Assert.Equal("Person", frm.Text)
                               atxtBoxes(frm)(0).Text = "Bea"
                               atxtBoxes(frm)(1).Text = "37"
@@ -82,7 +60,7 @@ Public Class FormTests
         objForm.objAddString("Name", "Ada", enmString.Textbox)
         objForm.objAddBoolean("Member", True, "Member")
         AddHandler objForm.evtVisualClosed, Sub(s, e) lstClosed.Add(e.blnCancelled)
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               Select Case vstrPath
                                   Case "Cancel" : btnFind(frm, "Cancel").PerformClick()
                                   Case "Escape" : GetType(Form).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {Keys.Escape})
@@ -103,7 +81,7 @@ Public Class FormTests
         Dim objNote = objForm.objAddString("Note", "n", enmString.Textbox)
         objCode.objAddDuty(New clsConstraintString(3), enmDutyBinding.CheckDataChanged, enmControlState.Enabled, objNote)
         objCode.objAddDuty(New clsConstraintString(3), enmDutyBinding.Validate Or enmDutyBinding.Exit, enmControlState.MarkAlert)
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               atxtBoxes(frm)(0).Text = "ab"
                               Assert.False(atxtBoxes(frm)(1).Enabled)
                               btnFind(frm, "OK").PerformClick()
@@ -132,7 +110,7 @@ Public Class FormTests
                           Assert.Equal({venmExpected.ToString(), "Always"}, lstRan)
                           lstRan.Clear()
                       End Sub
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               Dim atxt = atxtBoxes(frm)
                               Assert.False(objHidden.ctlWindowsControl.Visible)
                               dlgStep(enmDutyBinding.CheckFocusMessage)
@@ -159,7 +137,7 @@ Public Class FormTests
         Dim objForm As New clsDataForm("Check")
         Dim objCode = objForm.objAddString("Code", "a", enmString.Textbox)
         objCode.objAddDuty(objRecorder(lstRan, "Validate", vblnValid), enmDutyBinding.Validate Or If(vblnExit, enmDutyBinding.Exit, 0), enmControlState.MarkAlert).strHotTag = vstrHotTag
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               btnFind(frm, "OK").PerformClick()
                               Assert.Equal(vblnClosed, Not frm.Visible)
                               If frm.Visible Then frm.Close()
@@ -181,7 +159,7 @@ Public Class FormTests
         Dim objCode = objForm.objAddString("Code", "a", enmString.Textbox)
         Dim objTarget = objForm.objAddBoolean("Target", False, "Target")
         objCode.objAddDuty(objRecorder(New List(Of String), "Code", vblnValid), enmDutyBinding.CheckDataChanged, venmAction, objTarget)
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               atxtBoxes(frm)(0).Text = "b"
                               Dim ctlTarget = objTarget.ctlWindowsControl
                               Assert.Equal(vstrState, Trim(If(ctlTarget.Enabled, "Enabled", "") & If(ctlTarget.Visible, " Visible", "") & If(strMark(objTarget) <> "", " Marked", "")))
@@ -213,7 +191,7 @@ Public Class FormTests
         Dim objForm As New clsEventForm()
         objForm.objAddString("Name", "Ada", enmString.Textbox)
         objForm.AddDataControl(New clsUDStringList("Size", "S,M,L", 0, "Size", enmStringList.ListBox))
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               Dim txtName = atxtBoxes(frm)(0)
                               txtName.Text = "Bea"
                               Raise(txtName, "OnKeyDown", New KeyEventArgs(Keys.Return))
@@ -234,7 +212,7 @@ Public Class FormTests
         objForm.AddDataControl(New clsUDStringList("Colour", "Red,Green,Blue", 0, "Colour", enmStringList.Combobox))
         objForm.AddDataControl(New clsUDStringList("Size", "S,M,L", 0, "Size", enmStringList.ListBox))
         objForm.objAddDate("Born", #1/2/2000#, "Born")
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               Dim ctlAll = actlAll(frm)
                               Select Case vstrTag
                                   Case "Member" : ctlAll.OfType(Of CheckBox)().First().Checked = True
@@ -253,7 +231,7 @@ Public Class FormTests
         Dim objForm As New clsEventForm()
         Dim objName = objForm.objAddString("Name", "Ada", enmString.Textbox)
         objName.objAddDuty(New clsConstraintString(3), enmDutyBinding.CheckDataChanged Or enmDutyBinding.CheckClickMessage Or enmDutyBinding.Exit, enmControlState.MarkAlert)
-        ExposeOn(objForm, Sub(frm)
+        ExposeModal(objForm, Sub(frm)
                               Dim txtName = atxtBoxes(frm)(0)
                               txtName.Text = "Bo"
                               Raise(txtName, "OnKeyDown", New KeyEventArgs(Keys.Return))
