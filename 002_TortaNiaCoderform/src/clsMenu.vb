@@ -255,10 +255,10 @@ Public Class clsDataMenu
 	'********************************************************************
 	Protected Friend Overrides Sub GetMenuSiting(ByRef renmMenuSiting As enmMenuSitingSet)
 		Try
-			' Default siting counts as main, and because the parameter is ByRef the caller sees
-			' that change. A main menu cannot go into a context menu, nor a context menu into a
-			' main menu; other combinations pass.
-			If renmMenuSiting = enmMenuSitingSet.enmMenuDefaultSiting Then renmMenuSiting = enmMenuSitingSet.enmMenuMain
+			' Default siting takes this menu's own siting, and because the parameter is ByRef the
+			' caller sees that change. A main menu cannot go into a context menu, nor a context
+			' menu into a main menu; other combinations pass.
+			If renmMenuSiting = enmMenuSitingSet.enmMenuDefaultSiting Then renmMenuSiting = Me.enmMenuSiting
 
 			If Me.enmMenuSiting = enmMenuSitingSet.enmMenuMain And renmMenuSiting = enmMenuSitingSet.enmMenuContext Then
 				Throw New InvalidOperationException(strErr(enmErrSet.ERR_CONTEXT_MENU_ADDED_TO_MAIN, Me.strTag, ""))
@@ -291,7 +291,7 @@ Public Class clsDataMenu
 
                 'Find the Coderform name of the menu item clicked,
                 'ie remove the & char if it is present
-                strCoreName = Replace(objThisMenu.Text, "&", "")
+                strCoreName = Replace(Me.strTag, "&", "")
 
                 objMenuEventArgs = New clsMenuClickedEventArgs(strCoreName, Me.objCommandData)
 

@@ -183,10 +183,11 @@ Public MustInherit Class clsUDType
 	Protected Friend Overrides Function ctlGenerateControl() As Control
 		Dim ctlControl As Control
 
-		' The generated control is recorded in ctlVisual so that layout code can reach it.
+		' The generated control is recorded in ctlVisual so that layout code can reach it, and
+		' the base attaches the field's context menu to it.
 		ctlControl = Me.objPortedControl.ctlGenerateControl()
 		Me.ctlVisual.ctlWindowsControl = ctlControl
-		Return ctlControl
+		Return MyBase.ctlGenerateControl()
 	End Function
 	'********************************************************************
 	Private Sub DataEnteredEventHandler(ByVal vobjSender As Object) Handles mobjPortedControl.evtDataEntered

@@ -365,7 +365,7 @@ Public Class clsVisual
   End Sub
 
   Protected Friend Overridable Function ctlGenerateControl() As Control
-
+    Return ctlWindowsControl
   End Function
 
   Protected Friend Overridable Sub SelectControl()
