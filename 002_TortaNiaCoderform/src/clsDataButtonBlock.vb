@@ -129,9 +129,9 @@ Public Class clsDataButtonBlock
 			' gives a button with an empty caption.
 			For Each strButtonCaption In Split(vstrButtons, vstrDelimiter)
 
-				' Tags are vstrTag plus the zero-based position. For example, tag "Nav" with
-				' "Prev,Next" gives "Nav0" and "Nav1".
-				strButtonTag = vstrTag & CType(lngButtonIndex, Integer).ToString
+				' Tags are the block's tag plus the zero-based position. For example, tag "Nav"
+				' with "Prev,Next" gives "Nav0" and "Nav1".
+				strButtonTag = Me.strTag & CType(lngButtonIndex, Integer).ToString
 				objButton = New clsDataButton(strButtonCaption, False, strButtonTag, 8, 1, Nothing, enmButton.WindowsButton)
 				MyBase.AddDataControl(objButton)
 				lngButtonIndex = lngButtonIndex + 1
