@@ -196,9 +196,9 @@ Friend Class clsPortedLabel
             End If
 
             lblLabel.Width = lngWidth
-            ' The height is the font height times the number of lines. For example, a 13-pixel
-            ' font and 3 lines give 39.
-            lblLabel.Height = CInt(lblLabel.Font.Height * Me.sglDataHeight)
+            ' The height is the font height plus one per line, as a line that does not fit whole
+            ' is not drawn. For example, a 13-pixel font and 3 lines give 42.
+            lblLabel.Height = CInt((lblLabel.Font.Height + 1) * Me.sglDataHeight)
             Return lblLabel
         Catch ex As Exception
             Throw

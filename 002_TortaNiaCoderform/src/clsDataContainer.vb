@@ -17,15 +17,14 @@ Public MustInherit Class clsDataContainer
 	Private mobjDataControlCollection As clsDataControlCollection
 
 	''' <summary>
-	''' An unknown tag makes objGetDataControl return Nothing, so both accessors then throw
-	''' NullReferenceException.
+	''' An unknown tag throws ArgumentException with the ERR_DATA_CONTROL_NOT_FOUND text.
 	''' </summary>
 	Default Public Property Item(ByVal vstrTag As String) As String
 		Get
-			Item = objGetDataControl(vstrTag).strValue
+			Item = objDataControl(vstrTag).strValue
 		End Get
 		Set(ByVal Value As String)
-			objGetDataControl(vstrTag).strValue = Value
+			objDataControl(vstrTag).strValue = Value
 		End Set
 	End Property
 

@@ -38,6 +38,7 @@ Friend Class clsPortedBitmap
         Try
 
             mpbxPictureBox = New PictureBox()
+            mctlWindowsControl = mpbxPictureBox
             mpbxPictureBox.Image = vimgImage
             ' A Nothing image throws here. The box is sized once, to this image.
             mpbxPictureBox.Size = vimgImage.Size

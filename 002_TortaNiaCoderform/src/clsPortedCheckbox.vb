@@ -32,6 +32,7 @@ Friend Class clsPortedCheckbox
             ' Created first because the objValue setter writes to it. A starting value of True
             ' already raises CheckedChanged and so OnDataChanged.
             chkCheckbox = New CheckBox
+            mctlWindowsControl = chkCheckbox
 
             '- Assign
             objValue = vobjValue

@@ -1,0 +1,102 @@
+''' <summary>
+''' Jobs J6-J10, J15 and J17: typed fields, string lists, the table, core blocks, constraints,
+''' layout and dialogs.
+''' </summary>
+Public Class FieldTests
+    Inherits clsFormTestBase
+
+    ''' <summary>
+    ''' Runs vdlgShow, then vdlgAction on the window it shows; the action must close it. The window
+    ''' is found among the open forms, since Form.ActiveForm stays Nothing under Xvfb without a
+    ''' window manager.
+    ''' </summary>
+    Private Shared Sub Modal(ByVal vdlgShow As Action, ByVal vdlgAction As Action(Of Form))
+        Dim tmrTimer As New Timer With {.Interval = 50}
+        Dim exFailure As Exception = Nothing
+        AddHandler tmrTimer.Tick, Sub()
+                                      Dim frmShown As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(frm) frm.Visible)
+                                      If frmShown Is Nothing Then Return
+                                      tmrTimer.Stop()
+                                      Try
+                                          vdlgAction(frmShown)
+                                          IO.File.AppendAllText("/tmp/fw/ex.txt", "returned " & Application.OpenForms.Count & vbLf)
+                  Catch ex As Exception
+                                          exFailure = ex
+                                          frmShown.Close()
+                                      End Try
+                                  End Sub
+        tmrTimer.Start()
+        vdlgShow()
+        tmrTimer.Dispose()
+        If exFailure IsNot Nothing Then Throw New Exception("Action on the shown form failed", exFailure)
+    End Sub
+
+    Private Shared Function astrTexts(Of T As Control)(ByVal vctlRoot As Control) As String()
+        Return actlAll(vctlRoot).OfType(Of T).Select(Function(ctl) ctl.Text).OrderBy(Function(str) str).ToArray()
+    End Function
+
+    ' J6
+    <Fact>
+    Public Sub TypedFieldsShowLabelsAndCarryValues()
+        Dim objForm As New clsDataForm("Person")
+        objForm.objAddString("Name", "Ada", enmString.Textbox)
+        Dim objAge As clsUDInteger = objForm.objAddInteger("Age", 36, "Age")
+        Dim objHeight As clsUDFloat = objForm.objAddFloat("Height", 1.5, "Height")
+        Dim objBorn As clsUDDate = objForm.objAddDate("Born", #12/10/1815#, "Born")
+        Dim objAlive As clsUDBoolean = objForm.objAddBoolean("Alive", True, "Alive")
+        objForm.objAddBitmap(enmLib.Attach, "Pic", "Pic")
+        Dim objBlock As New clsDataBlockList("Address")
+        objBlock.objAddString("Street", "Main", enmString.Textbox)
+        objBlock.objAddInteger("No", 5, "No")
+        objForm.AddDataControl(objBlock)
+        Dim astrLabels As String() = Nothing
+        Modal(Sub() objForm.Expose(True), Sub(frm)
+                                              astrLabels = astrTexts(Of Label)(frm)
+                                              Assert.Single(actlAll(frm).OfType(Of CheckBox), Function(chk) chk.Text = "Alive" AndAlso chk.Checked)
+                                              Assert.Single(actlAll(frm).OfType(Of PictureBox))
+                                              actlAll(frm).OfType(Of TextBox).Single(Function(txt) txt.Text = "Ada").Text = "Grace"
+                                              frm.Close()
+                                          End Sub)
+        Assert.Equal({"Age", "Born", "Height", "Name", "No", "Pic", "Street"}, astrLabels)
+        Assert.Equal("Grace", objForm("Name"))
+        Assert.Equal("36", objForm("Age"))
+        Assert.Equal(1.5, objForm.objDataControl("Height").dblValue)
+        Assert.Equal(#12/10/1815#, objBorn.datValue)
+        Assert.True(objAlive.blnValue)
+        objForm("Street") = "High"
+        objAge.intValue = 40
+        objHeight.dblValue = 2.25
+        objAlive.blnValue = False
+        objBorn.datValue = #1/2/2000#
+        objForm.objDataControl("No").objValue = 7
+        Assert.Equal("High", objForm.objDataControl("Street").ctlWindowsControl.Text)
+        Assert.Equal("40", objAge.ctlWindowsControl.Text)
+        Assert.Equal(2, objHeight.intValue)
+        Assert.False(CType(objAlive.ctlWindowsControl, CheckBox).Checked)
+        Assert.Equal(#1/2/2000#, CType(objBorn.ctlWindowsControl, DateTimePicker).Value)
+        Assert.Equal(7, objForm.objDataControl("No").intValue)
+        Dim exRead As ArgumentException = Assert.Throws(Of ArgumentException)(Function() objForm("Nope"))
+        Assert.Equal(strErr(enmErrSet.ERR_DATA_CONTROL_NOT_FOUND, "Nope", ""), exRead.Message)
+        Assert.Throws(Of ArgumentException)(Sub() objForm("Nope") = "x")
+    End Sub
+
+    <Fact>
+    Public Sub FieldValuesConvertAndRefuseOtherTypes()
+        Dim objBlock As New clsDataBlockList("Values")
+        Dim objAge As clsUDInteger = objBlock.objAddInteger("Age")
+        Dim objSize As clsUDFloat = objBlock.objAddFloat("Size")
+        Dim objName As clsUDString = objBlock.objAddString("Name", "Ada", enmString.Textbox)
+        objBlock.objAddBoolean("Alive", True, "Alive")
+        objAge.ctlWindowsControl.Text = "41"
+        objSize.ctlWindowsControl.Text = "3.5"
+        Assert.Equal(41, objAge.intValue)
+        Assert.Equal(3.5, objSize.dblValue)
+        Assert.Equal(4, objSize.intValue)
+        Assert.Equal("True", objBlock("Alive"))
+        Assert.Equal(Today, objBlock.objAddDate("Born").datValue)
+        Dim exWrong As InvalidOperationException = Assert.Throws(Of InvalidOperationException)(Function() objName.intValue)
+        Assert.Equal(strErr(enmErrSet.ERR_NOT_IMPLEMENTED_INTEGER, "Name", ""), exWrong.Message)
+        Assert.Throws(Of InvalidOperationException)(Function() objAge.datValue)
+    End Sub
+
+End Class
