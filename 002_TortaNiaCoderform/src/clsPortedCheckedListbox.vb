@@ -40,9 +40,10 @@ Friend Class clsPortedCheckedListbox
             Dim intCurrentValue As Integer
 
             Try
-                ' This clears only the highlight. Existing checks stay, so the loop below adds
-                ' to them.
-                lstListbox.ClearSelected()
+                ' Existing checks are cleared first, so the new array replaces them.
+                For intCurrentValue = 0 To lstCheckedListbox.Items.Count - 1
+                    lstCheckedListbox.SetItemChecked(intCurrentValue, False)
+                Next
 
                 aintValues = CType(Value, Integer())
                 For Each intCurrentValue In aintValues

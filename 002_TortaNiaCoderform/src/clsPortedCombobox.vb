@@ -27,13 +27,13 @@ Friend Class clsPortedCombobox
         Set(ByVal Value As Object)
             Dim intIndex As Integer
 
-            ' The setter takes a single Integer, unlike the array the getter returns. CInt on
-            ' an Integer array throws.
-            intIndex = CInt(Value)
+            ' The setter takes an index array like the one the getter returns, and uses its first
+            ' entry.
+            intIndex = CType(Value, Integer())(0)
 
-            ' The selection changes only when the new index is at least -1 and greater than
-            ' the current one. For example, with 3 selected, setting 1 leaves 3 selected.
-            If (cboCombobox.SelectedIndex < intIndex AndAlso intIndex > -2) Then _
+            ' The selection changes only when the new index is at least -1 and within the
+            ' items.
+            If (cboCombobox.Items.Count > intIndex AndAlso intIndex > -2) Then _
                 cboCombobox.SelectedIndex = intIndex
         End Set
     End Property
@@ -67,7 +67,7 @@ Friend Class clsPortedCombobox
         cboCombobox = New ComboBox
 
         astrGamut = vastrGamut
-        objValue = vintValue
+        objValue = New Integer() {vintValue}
 
         mctlWindowsControl = cboCombobox
 

@@ -99,4 +99,48 @@ Public Class FieldTests
         Assert.Throws(Of InvalidOperationException)(Function() objAge.datValue)
     End Sub
 
+    ' J7
+    <Fact>
+    Public Sub StringListsReadAndWriteTheSelection()
+        Dim aenmTypes As enmStringList() = {enmStringList.ListBox, enmStringList.ListBoxMultiSelect, enmStringList.CheckedListbox,
+            enmStringList.Combobox, enmStringList.CheckChoice, enmStringList.RadioChoice}
+        Dim objForm As New clsDataForm("Lists")
+        Dim aobjLists As clsUDStringList() = aenmTypes.Select(Function(enmType) New clsUDStringList(enmType.ToString, "Red, Green ,Blue", 1, enmType.ToString, enmType)).ToArray()
+        For Each objList As clsUDStringList In aobjLists
+            objForm.AddDataControl(objList, True)
+        Next
+        Modal(Sub() objForm.Expose(True), Sub(frm)
+                                              For Each objList As clsUDStringList In aobjLists
+                                                  Assert.Equal("Green", objList.strValue)
+                                                  objList.intSelection = 2
+                                                  Assert.Equal({2}, CType(objList.objValueUI, Integer()))
+                                                  Assert.Equal({"Blue"}, objList.astrValue)
+                                              Next
+                                              For Each objList As clsUDStringList In {aobjLists(1), aobjLists(2), aobjLists(4)}
+                                                  objList.aintSelection = {0, 2}
+                                                  Assert.Equal({0, 2}, CType(objList.objValueUI, Integer()))
+                                                  Assert.Equal({"Red", "Blue"}, objList.astrValue)
+                                              Next
+                                              aobjLists(3).intSelection = 0
+                                              Assert.Equal("Red", aobjLists(3).ctlWindowsControl.Text)
+                                              CType(aobjLists(5).ctlWindowsControl.Controls(1), RadioButton).Checked = True
+                                              frm.Close()
+                                          End Sub)
+        Assert.Equal("Red", aobjLists(3).strValue)
+        Assert.Equal(1, aobjLists(5).intSelection)
+        Dim exCast As InvalidOperationException = Assert.Throws(Of InvalidOperationException)(Sub() aobjLists(0).objGamut = 5)
+        Assert.Equal(strErr(enmErrSet.ERR_CAST, "ListBox", ""), exCast.Message)
+        Assert.Throws(Of InvalidOperationException)(Sub() aobjLists(0).strValue = "Red")
+    End Sub
+
+    <Fact>
+    Public Sub EmptySelectionReadsAsNothing()
+        Dim objList As New clsUDStringList("Pick", "a,b", 0, "Pick", enmStringList.CheckChoice)
+        objList.aintSelection = New Integer() {}
+        Assert.Empty(CType(objList.objValueUI, Integer()))
+        Assert.Equal(0, objList.intSelection)
+        Assert.Null(objList.strValue)
+        Assert.Null(objList.astrValue)
+    End Sub
+
 End Class
