@@ -105,6 +105,7 @@ Friend Class clsPortedListView
             sglDataHeight = vsglDataHeight
 
             lsvListView = New ListView
+            mctlWindowsControl = lsvListView
             lsvListView.View = View.Details
             lsvListView.LabelEdit = False
             lsvListView.AllowColumnReorder = True
@@ -166,7 +167,8 @@ Friend Class clsPortedListView
                 lsvListView.Columns.Remove(lsvListView.Columns(0))
             Next
 
-            For Each lviItem In lsvListView.Items
+            ' A copy is walked, since each removal shifts the items still to come.
+            For Each lviItem In New ArrayList(lsvListView.Items)
                 lviItem.Remove()
             Next
 

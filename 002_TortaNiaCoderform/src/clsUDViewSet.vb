@@ -8,14 +8,15 @@ Partial Public Class clsUDViewSet
 
 #Region " Initializing "
     ''' <summary>
-    ''' The table is held by the table control, not by objValue, which the base receives as Nothing.
+    ''' The table is held by the table control, not by objValue, which the base receives as an
+    ''' empty selection.
     ''' For Custom no control is built, and objGamut then has no control to read or write.
     ''' </summary>
     Public Sub New(ByVal vstrCaption As String, ByVal vdtaTable As DataTable, _
         Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vstrFormat As String = "", _
         Optional ByVal venmVisualType As enmViewSet = enmViewSet.ListView)
         'common to all
-        MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
+        MyBase.New(vstrTag, vstrCaption, New Integer() {}, enmDataBindingType.UserBinding)
         Try
             'create type
             Select Case venmVisualType

@@ -143,4 +143,39 @@ Public Class FieldTests
         Assert.Null(objList.astrValue)
     End Sub
 
+    Private Shared Function dtaPeople(ByVal ParamArray vastrNames As String()) As DataTable
+        Dim dtaTable As New DataTable("People")
+        dtaTable.Columns.Add("Name", GetType(String))
+        dtaTable.Columns.Add("Age", GetType(Integer))
+        For intRow As Integer = 0 To vastrNames.Length - 1
+            dtaTable.Rows.Add(vastrNames(intRow), 30 + intRow)
+        Next
+        Return dtaTable
+    End Function
+
+    ' J8
+    <Fact>
+    Public Sub TableShowsRowsAndReadsTheSelection()
+        Dim objForm As New clsDataForm("Table")
+        Dim objTable As New clsUDViewSet("People", dtaPeople("Ada", "Grace", "Alan"), "People", "Name:12, Age")
+        objForm.AddDataControl(objTable, True)
+        Assert.Equal(0, objTable.intSelection)
+        Modal(Sub() objForm.Expose(True), Sub(frm)
+                                              Dim lsvTable As ListView = actlAll(frm).OfType(Of ListView).Single()
+                                              Assert.Equal({"_RecordIndex", "Name", "Age"}, lsvTable.Columns.Cast(Of ColumnHeader).Select(Function(col) col.Text))
+                                              Assert.Equal(CInt(lsvTable.Font.SizeInPoints * 0.7 * 12) + 8, lsvTable.Columns(1).Width)
+                                              Assert.Equal({"Ada|30", "Grace|31", "Alan|32"}, lsvTable.Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.SubItems(1).Text & "|" & lvi.SubItems(2).Text))
+                                              lsvTable.Items(2).Selected = True
+                                              lsvTable.Items(0).Selected = True
+                                              Assert.Equal({0, 2}, objTable.aintSelection)
+                                              objTable.objGamut = dtaPeople("Linus")
+                                              Assert.Equal(1, lsvTable.Items.Count)
+                                              Assert.Equal(3, lsvTable.Columns.Count)
+                                              frm.Close()
+                                          End Sub)
+        Assert.Equal(0, objTable.intSelection)
+        Dim exCast As InvalidOperationException = Assert.Throws(Of InvalidOperationException)(Sub() objTable.objGamut = "x")
+        Assert.Equal(strErr(enmErrSet.ERR_CAST, "People", ""), exCast.Message)
+    End Sub
+
 End Class
