@@ -88,11 +88,10 @@ Public Class clsCoreCheckBlock
 
         Try
             Dim strChar As String
-            ' Iterating a String yields its characters. Each character of vstrOptionsCSV, commas
-            ' included, becomes its own choice.
-            For Each strChar In vstrOptionsCSV
+            ' Each comma-separated entry of vstrOptionsCSV, trimmed, becomes its own choice.
+            For Each strChar In Split(vstrOptionsCSV, strCOMMA)
 
-                AddChoice(strChar)
+                AddChoice(strChar.Trim)
             Next
         Catch vobjException As Exception
 

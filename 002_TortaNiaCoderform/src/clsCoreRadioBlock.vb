@@ -1,7 +1,7 @@
 Option Explicit On 
 
 ''' <summary>
-''' A block holding one radio-choice list. intValue reads and writes that list's value directly.
+''' A block holding one radio-choice list. intValue reads and writes that list's selected index.
 ''' </summary>
 Public Class clsCoreRadioBlock
     Inherits clsDataBlockList
@@ -9,10 +9,10 @@ Public Class clsCoreRadioBlock
 
     Public Overrides Property intValue() As Integer
         Get
-            Return objOptions.intValue
+            Return objOptions.intSelection
         End Get
         Set(ByVal Value As Integer)
-            objOptions.intValue = Value
+            objOptions.intSelection = Value
         End Set
     End Property
 

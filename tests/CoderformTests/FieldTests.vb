@@ -178,4 +178,34 @@ Public Class FieldTests
         Assert.Equal(strErr(enmErrSet.ERR_CAST, "People", ""), exCast.Message)
     End Sub
 
+    ' J9
+    <Fact>
+    Public Sub CoreBlocksCarryMaskChoiceAndTexts()
+        Dim objForm As New clsDataForm("Blocks")
+        Dim objColours As New clsCoreCheckBlock("Colours", "Red, Green,Blue", enmBorderStyle.Rectangular)
+        Dim objSizes As New clsCoreCheckBlock("Sizes", enmBorderStyle.FixedSingle, {"S", "M"})
+        Dim objPick As New clsCoreRadioBlock("Pick", enmBorderStyle.None, {"One", "Two", "Three"})
+        Dim objAddress As New clsCoreStringBlock("Address", "Street, Town,Zip")
+        For Each objBlock As clsDataBlockList In {objColours, objSizes, objPick, objAddress}
+            objForm.AddDataControl(objBlock)
+        Next
+        Modal(Sub() objForm.Expose(True), Sub(frm)
+                                              Assert.Equal({"Blue", "Green", "M", "One", "Red", "S", "Three", "Two"},
+                                                           actlAll(frm).Where(Function(ctl) TypeOf ctl Is CheckBox OrElse TypeOf ctl Is RadioButton).Select(Function(ctl) ctl.Text).OrderBy(Function(str) str))
+                                              Assert.Equal(3, actlAll(objAddress.ctlWindowsControl).OfType(Of TextBox).Count)
+                                              objColours.intValue = 5
+                                              CType(objSizes.objDataControl("M").ctlWindowsControl, CheckBox).Checked = True
+                                              objPick.intValue = 2
+                                              objForm("Town") = "Leeds"
+                                              frm.Close()
+                                          End Sub)
+        Assert.Equal("True|False|True", objForm("Red") & "|" & objForm("Green") & "|" & objForm("Blue"))
+        Assert.Equal(2, objSizes.intValue)
+        Assert.Equal("Three", objPick.objOptions.strValue)
+        Assert.Equal(2, objPick.intValue)
+        Assert.Equal("Leeds", objAddress.objDataControl("Town").ctlWindowsControl.Text)
+        Dim exTwice As ArgumentException = Assert.Throws(Of ArgumentException)(Sub() objSizes.AddChoice("M"))
+        Assert.Equal(strErr(enmErrSet.ERR_TAG_EXISTS, "M"), exTwice.Message)
+    End Sub
+
 End Class
