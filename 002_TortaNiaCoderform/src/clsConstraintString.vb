@@ -76,7 +76,7 @@ Public Class clsConstraintString
 
                 Case enmCONSTRAINT_STRING.NUMERIC
                     strMessage = strRes("MSG_CONSTRAINT_NUMERIC")
-                    mstrPattern = "^([+-]{0,1}[\d].{0,1}[\d]+)*$"
+                    mstrPattern = "^([+-]{0,1}[\d]*\.{0,1}[\d]+)*$"
 
                 Case enmCONSTRAINT_STRING.ALPHANUMERIC
                     strMessage = strRes("MSG_CONSTRAINT_ALPHANUMERIC")

@@ -64,8 +64,9 @@ Public Class clsConstraintStringList
         Try
             Select Case venmConstraintType
                 Case enmCONSTRAINT_STRINGLIST.AT_LEAST_ONE
-                    ' The number of entries must be at least one.
+                    ' The number of entries must be at least one, with no upper limit.
                     mdblMin = 1
+                    mdblMax = Int32.MaxValue
                     If vstrMessage <> "" Then
                         strMessage = vstrMessage
                     Else

@@ -208,4 +208,76 @@ Public Class FieldTests
         Assert.Equal(strErr(enmErrSet.ERR_TAG_EXISTS, "M"), exTwice.Message)
     End Sub
 
+    ' J10
+    <Fact>
+    Public Sub ConstraintsPassFailAndFillTheirMessages()
+        Dim objNumber As New clsConstraintNumeric(1, 10)
+        Dim objText As New clsConstraintString(2, 4)
+        Dim objDate As New clsConstraintDate(#1/1/2024#, #12/31/2024#)
+        Dim objChoice As New clsConstraintStringList(enmCONSTRAINT_STRINGLIST.AT_LEAST_ONE, "")
+        Assert.True(objNumber.blnIsValid(5) AndAlso objText.blnIsValid("abc") AndAlso objDate.blnIsValid(#6/1/2024#) AndAlso objChoice.blnIsValid(New Integer() {0, 2}))
+        Assert.False(objNumber.blnIsValid(11) OrElse objText.blnIsValid("abcde") OrElse objDate.blnIsValid(#1/1/2025#) OrElse objChoice.blnIsValid(New Integer() {}))
+        Assert.Equal("Enter a whole number from 1 to 10.", objNumber.strMessage)
+        Assert.Equal("Enter from 2 to 4 characters.", objText.strMessage)
+        Assert.Equal("Enter a date from " & #1/1/2024#.ToString("D") & " to " & #12/31/2024#.ToString("D") & ".", objDate.strMessage)
+        Assert.Equal("Choose at least one entry.", objChoice.strMessage)
+    End Sub
+
+    <Theory>
+    <InlineData(enmCONSTRAINT_STRING.TELEPHONE_INTL, "+44 (20) 7946 0000", "12-34", "MSG_CONSTRAINT_TELEPHONE_INTL")>
+    <InlineData(enmCONSTRAINT_STRING.TELEPHONE_US, "(555) 123-4567", "555-12-4567", "MSG_CONSTRAINT_TELEPHONE_US")>
+    <InlineData(enmCONSTRAINT_STRING.EMAIL_WEAK, "ada@example.org", "ada.example.org", "MSG_CONSTRAINT_EMAIL_WEAK")>
+    <InlineData(enmCONSTRAINT_STRING.EMAIL_STRONG, "ada.king@example.org", "ada@@example", "MSG_CONSTRAINT_EMAIL_STRONG")>
+    <InlineData(enmCONSTRAINT_STRING.POSTCODE_UK, "SW1A 1AA", "sw1a 1aa", "MSG_CONSTRAINT_POSTCODE_UK")>
+    <InlineData(enmCONSTRAINT_STRING.ALPHA, "Ada King", "Ada2", "MSG_CONSTRAINT_ALPHA")>
+    <InlineData(enmCONSTRAINT_STRING.NUMERIC, "-12.5", "12a5b", "MSG_CONSTRAINT_NUMERIC")>
+    <InlineData(enmCONSTRAINT_STRING.ALPHANUMERIC, "Ada2", "Ada 2", "MSG_CONSTRAINT_ALPHANUMERIC")>
+    <InlineData(enmCONSTRAINT_STRING.ZIPCODE, "12345-6789", "1234", "MSG_CONSTRAINT_ZIPCODE")>
+    <InlineData(enmCONSTRAINT_STRING.USERNAME_WEAK, "adaking", "ada1king", "MSG_CONSTRAINT_USERNAME_WEAK")>
+    <InlineData(enmCONSTRAINT_STRING.PASSWORD_WEAK, "s3cret!", "s3c ret", "MSG_CONSTRAINT_PASSWORD_WEAK")>
+    <InlineData(enmCONSTRAINT_STRING.URL, "http://example.org/a?b=1", "example", "MSG_CONSTRAINT_URL")>
+    Public Sub StringPatternsPassGoodAndFailBadText(ByVal venmPattern As enmCONSTRAINT_STRING, ByVal vstrGood As String, ByVal vstrBad As String, ByVal vstrKey As String)
+        Dim objConstraint As New clsConstraintString(venmPattern)
+        Assert.True(objConstraint.blnIsValid(vstrGood))
+        Assert.False(objConstraint.blnIsValid(vstrBad))
+        Assert.Equal(strRes(vstrKey), objConstraint.strMessage)
+    End Sub
+
+    <Fact>
+    Public Sub ConstraintBoundsInversionAndOwnRules()
+        Dim objOwn As New clsConstraintString("^[A-Z]{3}$", "Three capitals")
+        Assert.True(objOwn.blnIsValid("ABC"))
+        Assert.False(objOwn.blnIsValid("ABCD"))
+        Assert.Equal("Three capitals", objOwn.strMessage)
+        Dim objOutside As New clsConstraintNumeric(1, 10, "Not %min% to %max%", True)
+        Assert.True(objOutside.blnIsValid(0) AndAlso Not objOutside.blnIsValid(1) AndAlso Not objOutside.blnIsValid(10))
+        Assert.Equal("Not 1 to 10", objOutside.strMessage)
+        Dim objReal As New clsConstraintNumeric(0.5, 2.5)
+        Assert.True(objReal.blnIsValid("2.5") AndAlso Not objReal.blnIsValid("2.6"))
+        Assert.Equal("Enter a number from 0.5 to 2.5.", objReal.strMessage)
+        Dim objOrNull As New clsConstraintNumeric(enmCONSTRAINT_NUMERIC.POSITIVE_INTEGER_OR_NULL)
+        Dim objPositive As New clsConstraintNumeric(enmCONSTRAINT_NUMERIC.POSITIVE_INTEGER)
+        Assert.True(objOrNull.blnIsValid("") AndAlso objPositive.blnIsValid("0"))
+        Assert.False(objPositive.blnIsValid("") OrElse objPositive.blnIsValid("-1") OrElse objPositive.blnIsValid("-") OrElse objPositive.blnIsValid("1x"))
+        Assert.Equal("Enter a whole number from 0 to 2147483647.", objPositive.strMessage)
+        Dim objCount As New clsConstraintStringList(1, 2, "")
+        Assert.True(objCount.blnIsValid(New Integer() {4}) AndAlso Not objCount.blnIsValid(New Integer() {0, 1, 2}))
+        Assert.Equal("Choose from 1 to 2 entries.", objCount.strMessage)
+        Dim objEntries As New clsConstraintStringList(1, 3)
+        Assert.True(objEntries.blnIsValid(New Integer() {1, 3}) AndAlso Not objEntries.blnIsValid(New Integer() {0, 2}))
+    End Sub
+
+    <Fact>
+    Public Sub DateConstraintsCheckWeekdaysAndOpenRanges()
+        Dim objWeekday As New clsConstraintDate(enmCONSTRAINT_DATE.WEEKDAY)
+        Dim objWeekend As New clsConstraintDate(enmCONSTRAINT_DATE.WEEKDAY, "", True)
+        Assert.True(objWeekday.blnIsValid(#6/3/2024#) AndAlso objWeekend.blnIsValid(#6/1/2024#) AndAlso objWeekend.blnIsValid(#6/2/2024#))
+        Assert.False(objWeekday.blnIsValid(#6/1/2024#) OrElse objWeekend.blnIsValid(#6/7/2024#))
+        Assert.Equal("Enter a weekday.", objWeekday.strMessage)
+        Assert.Equal("Enter a date at the weekend.", objWeekend.strMessage)
+        Dim objAfter As New clsConstraintDate(#1/1/1900#, #1/31/9999#)
+        Assert.True(objAfter.blnIsValid(Today) AndAlso Not objAfter.blnIsValid(Today.AddDays(-1)))
+        Assert.Equal("Enter a date from " & Today.ToString("D") & " on.", objAfter.strMessage)
+    End Sub
+
 End Class
