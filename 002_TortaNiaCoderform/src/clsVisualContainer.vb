@@ -123,7 +123,7 @@ Public MustInherit Class clsVisualContainer : Inherits clsVisual
 				Case enmBorderStyle.TitleBar
 					panCurrent = New Panel
 					mctlSep = New clsSeparatorControl(vstrCaption, -1)
-					panCurrent.Controls.Add(mctlSep)
+					panCurrent.Controls.Add(mctlSep.ctlGenerateControl())
 					Me.ctlWindowsControl = panCurrent
 				Case enmBorderStyle.GradientBar
 					panCurrent = New Panel

@@ -280,4 +280,102 @@ Public Class FieldTests
         Assert.Equal("Enter a date from " & Today.ToString("D") & " on.", objAfter.strMessage)
     End Sub
 
+    ' J15
+    <Fact>
+    Public Sub LayoutPlacesLeavesFixedAndLocatedControls()
+        Dim objForm As New clsDataForm("Layout")
+        Dim objBlock As New clsDataBlockList("Grid", enmBorderStyle.None, enmCompactionSet.None)
+        Dim aobjFields As clsUDInteger() = "ABCDE".Select(Function(chr) New clsUDInteger(chr, 0, chr)).ToArray()
+        objBlock.AddDataControl(aobjFields(0))
+        objBlock.AddDataControl(aobjFields(1), enmPositionSet.RightMiddle)
+        objBlock.AddDataControl(aobjFields(2))
+        objBlock.AddDataControl(aobjFields(3))
+        aobjFields(3).Fix(enmPositionSet.TopRight)
+        aobjFields(4).Locate(aobjFields(2), enmPositionSet.RightLower)
+        objBlock.AddDataControl(aobjFields(4))
+        Dim objLeaves As New clsDataLeaves("Leaves")
+        objLeaves.AddDataControl(objBlock, "First")
+        objLeaves.AddDataControl(New clsCoreStringBlock("Second", "Town", 10, enmBorderStyle.TitleBar, ","), "Second")
+        objForm.AddDataControl(objLeaves)
+        Modal(Sub() objForm.Expose(True), Sub(frm)
+                                              Dim tclLeaves As TabControl = actlAll(frm).OfType(Of TabControl).Single()
+                                              Assert.Equal({"First", "Second"}, tclLeaves.TabPages.Cast(Of TabPage).Select(Function(tbp) tbp.Text))
+                                              Assert.Contains(aobjFields(0).ctlWindowsControl, actlAll(tclLeaves.TabPages(0)))
+                                              Assert.Single(actlAll(tclLeaves.TabPages(1)).OfType(Of TextBox))
+                                              frm.Close()
+                                          End Sub)
+        Dim intW As Integer = aobjFields(0).ctlWindowsControl.Width, intH As Integer = aobjFields(0).ctlWindowsControl.Height
+        Assert.Equal({New Point(0, intH), New Point(intW, intH), New Point(0, 2 * intH), New Point(intW, 0), New Point(intW, 2 * intH)},
+                     aobjFields.Select(Function(objField) objField.ctlWindowsControl.Location))
+        Assert.Equal(strErr(enmErrSet.ERR_DATA_CONTROL_NOT_STATIC, "D", ""),
+                     Assert.Throws(Of InvalidOperationException)(Sub() aobjFields(3).Locate(aobjFields(0), enmPositionSet.BottomLeft)).Message)
+        Dim objStray As New clsUDInteger("Stray", 0, "Stray")
+        Call New clsDataBlock("Other").AddDataControl(objStray)
+        Assert.Equal(strErr(enmErrSet.ERR_DATA_CONTROL_DIFFERENT_CONTAINERS, "Stray", ""),
+                     Assert.Throws(Of InvalidOperationException)(Sub() objStray.Locate(aobjFields(0), enmPositionSet.BottomLeft)).Message)
+    End Sub
+
+    <Theory>
+    <InlineData(enmBorderStyle.None, GetType(Panel))>
+    <InlineData(enmBorderStyle.FixedSingle, GetType(Panel))>
+    <InlineData(enmBorderStyle.Fixed3D, GetType(Panel))>
+    <InlineData(enmBorderStyle.Rectangular, GetType(GroupBox))>
+    <InlineData(enmBorderStyle.TitleBar, GetType(Panel))>
+    <InlineData(enmBorderStyle.GradientBar, GetType(Panel))>
+    <InlineData(enmBorderStyle.Tab, GetType(TabControl))>
+    Public Sub BorderStylesWrapTheBlockBelowItsCaption(ByVal venmBorder As enmBorderStyle, ByVal vtypOuter As Type)
+        Dim objBlock As New clsDataBlockList("Frame", venmBorder)
+        Dim objField As clsUDString = objBlock.objAddString("Name", "Ada", enmString.Textbox)
+        Dim ctlOuter As Control = objBlock.ctlGenerateControl()
+        Assert.IsType(vtypOuter, ctlOuter)
+        If venmBorder <= enmBorderStyle.Fixed3D Then Assert.Equal(CType(venmBorder, BorderStyle), CType(ctlOuter, Panel).BorderStyle)
+        Dim ctlContent As Control = objField.ctlWindowsControl.Parent
+        Dim ctlHeader As Control = ctlOuter.Controls.Cast(Of Control).FirstOrDefault(Function(ctl) ctl IsNot ctlContent)
+        If venmBorder = enmBorderStyle.TitleBar OrElse venmBorder = enmBorderStyle.GradientBar Then
+            Assert.True(ctlHeader.Height > 10 AndAlso ctlContent.Top >= ctlHeader.Bottom)
+            Assert.Equal("Frame", CType(ctlHeader, Object).strCaption)
+        ElseIf venmBorder = enmBorderStyle.Rectangular OrElse venmBorder = enmBorderStyle.Tab Then
+            Assert.Equal("Frame", If(venmBorder = enmBorderStyle.Tab, ctlContent.Parent, ctlOuter).Text)
+        End If
+        Assert.True(ctlOuter.Height >= ctlContent.Bottom AndAlso ctlOuter.Width >= ctlContent.Right)
+    End Sub
+
+    <Theory>
+    <InlineData(enmCompactionSet.None, 0, 0, 0)>
+    <InlineData(enmCompactionSet.VeryCompact, 2, 1, 1)>
+    <InlineData(enmCompactionSet.Compact, 6, 3, 2)>
+    <InlineData(enmCompactionSet.Regular, 10, 5, 5)>
+    <InlineData(enmCompactionSet.Dispersed, 14, 7, 10)>
+    <InlineData(enmCompactionSet.VeryDispersed, 18, 9, 16)>
+    Public Sub CompactionSetsMarginsAndPads(ByVal venmCompaction As enmCompactionSet, ByVal vintSide As Integer, ByVal vintTop As Integer, ByVal vintPad As Integer)
+        Dim objBlock As New clsDataBlockList("Pads", enmBorderStyle.None, venmCompaction)
+        Dim objFirst As New clsUDInteger("First", 1, "First"), objSecond As New clsUDInteger("Second", 2, "Second")
+        objBlock.AddDataControl(objFirst)
+        objBlock.AddDataControl(objSecond)
+        objBlock.ctlGenerateControl()
+        Assert.Equal(New Point(vintSide, vintTop), objFirst.ctlWindowsControl.Parent.Location)
+        Assert.Equal(vintPad, objFirst.ctlWindowsControl.Top)
+        Assert.Equal(vintPad, objSecond.ctlWindowsControl.Top - objFirst.ctlWindowsControl.Bottom)
+    End Sub
+
+    ''' <summary>vintAcross, vintDown: -1 before, 0 start-aligned, 1 centred, 2 end-aligned, 3 after the field.</summary>
+    <Theory>
+    <InlineData(enmPositionSet.LeftUpper, -1, 0)>
+    <InlineData(enmPositionSet.LeftMiddle, -1, 1)>
+    <InlineData(enmPositionSet.LeftLower, -1, 2)>
+    <InlineData(enmPositionSet.TopLeft, 0, -1)>
+    <InlineData(enmPositionSet.TopMiddle, 1, -1)>
+    <InlineData(enmPositionSet.BottomRight, 2, 3)>
+    <InlineData(enmPositionSet.RightMiddle, 3, 1)>
+    Public Sub LabelsSitWhereTheirPositionSays(ByVal venmPosition As enmPositionSet, ByVal vintAcross As Integer, ByVal vintDown As Integer)
+        Dim objBlock As New clsDataBlockList("Labels", enmBorderStyle.None, enmCompactionSet.None, venmPosition)
+        Dim ctlField As Control = objBlock.objAddString("Name", "Ada", enmString.Textbox).ctlWindowsControl
+        objBlock.objAddInteger("Age", 36, "Age")
+        objBlock.ctlGenerateControl()
+        Dim lblName As Label = ctlField.Parent.Controls.OfType(Of Label).First()
+        Dim aintX As Integer() = {ctlField.Left - lblName.Width, ctlField.Left, ctlField.Left + CInt((ctlField.Width - lblName.Width) / 2), ctlField.Right - lblName.Width, ctlField.Right}
+        Dim aintY As Integer() = {ctlField.Top - lblName.Height, ctlField.Top, ctlField.Top + CInt((ctlField.Height - lblName.Height) / 2), ctlField.Bottom - lblName.Height, ctlField.Bottom}
+        Assert.Equal(New Point(aintX(vintAcross + 1), aintY(vintDown + 1)), lblName.Location)
+    End Sub
+
 End Class
