@@ -132,9 +132,10 @@ Partial Public Class clsAboutForm
             AddDataControl(objDBLighArea)
 
             Dim objSeparator As New clsUDString("", enmString.LabelSeparator)
-            ' Reads mobjApp, so this must follow its creation above. The width is in separator
-            ' units of about 5.8 pixels. A 60-character name gives 54 units, about 312 pixels.
-            objSeparator.sglDataWidth = strApplication.Length - 6
+            ' Reads the name mobjApp was given as its caption, so this must follow its creation
+            ' above. The width is in separator units of about 5.8 pixels. A 60-character name gives
+            ' 54 units, about 312 pixels.
+            objSeparator.sglDataWidth = mobjApp.strCaption.Length - 6
             AddDataControl(objSeparator)
 
 

@@ -22,8 +22,8 @@ Partial Public Class clsCoreDialog
             ctlVisualContainer.intBottomMargin = 10
 
             mobjDataBlockList = New clsDataBlockList(strEMPTY, enmBorderStyle.None)
-            ' The label carries the same tag as the form itself.
-            mobjUDString = mobjDataBlockList.objAddString(vstrTAG, enmString.Label)
+            ' The label carries the same tag as the form itself, and no caption beside it.
+            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, vstrTAG, -1, -1, enmString.Label)
 
 
             AddDataControl(mobjDataBlockList)

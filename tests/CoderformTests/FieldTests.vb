@@ -378,4 +378,33 @@ Public Class FieldTests
         Assert.Equal(New Point(aintX(vintAcross + 1), aintY(vintDown + 1)), lblName.Location)
     End Sub
 
+    ' J17
+    <Fact>
+    Public Sub DialogsShowTheirTextsAndButtons()
+        Dim objAbout As New clsAboutForm("CoderForm Pods", "About Pods", GetType(clsDataForm).Assembly)
+        objAbout.strDescription = "A viewer"
+        Dim blnClosedByOK As Boolean
+        Modal(Sub() objAbout.Expose(True), Sub(frm)
+                                               Dim astrShown As String() = astrTexts(Of Label)(frm)
+                                               For Each strText As String In {"CoderForm Pods", "A viewer", GetType(clsDataForm).Assembly.GetName.FullName, strUntag("Attention: This program is protected by copyright law.  <nl>Unauthorized reproduction, reverse engineering or<nl>distribution is prohibited.")}
+                                                   Assert.Contains(strText, astrShown)
+                                               Next
+                                               Assert.True(actlAll(frm).OfType(Of clsSeparatorControl).Single().Width > 100)
+                                               actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK").PerformClick()
+                                               blnClosedByOK = Not frm.Visible
+                                               frm.Close()
+                                           End Sub)
+        Assert.True(blnClosedByOK)
+        Dim objDialog As New clsCoreDialog()
+        Modal(Sub() objDialog.Show("Save the changes?", "Question"), Sub(frm)
+                                                                        Assert.Equal("Question", frm.Text)
+                                                                        Assert.Equal({"Save the changes?"}, astrTexts(Of Label)(frm))
+                                                                        Assert.Equal({"Cancel", "OK"}, astrTexts(Of Button)(frm))
+                                                                        frm.Close()
+                                                                    End Sub)
+        Dim blnAnswer As Boolean = True
+        Modal(Sub() blnAnswer = blnCoreDialog("Proceed?", "Check"), Sub(frm) actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "Cancel").PerformClick())
+        Assert.False(blnAnswer)
+    End Sub
+
 End Class
