@@ -22,8 +22,9 @@ Partial Public Class clsCoreDialog
             ctlVisualContainer.intBottomMargin = 10
 
             mobjDataBlockList = New clsDataBlockList(strEMPTY, enmBorderStyle.None)
-            ' The label carries the same tag as the form itself, and no caption beside it.
-            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, vstrTAG, -1, -1, enmString.Label)
+            ' The label carries the same tag as the form itself, no caption beside it, and widths
+            ' of -2, so it sizes itself to the message.
+            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, vstrTAG, -2, -2, enmString.Label)
 
 
             AddDataControl(mobjDataBlockList)

@@ -340,10 +340,11 @@ Public Class FieldTests
               End Sub)
         Assert.True(blnClosedByOK)
         Dim objDialog As New clsCoreDialog()
-        Modal(Sub() objDialog.Show("Save the changes?", "Question"),
+        Modal(Sub() objDialog.Show("Do you want to save the changes you made to the document?", "Question"),
               Sub(frm)
                   Assert.Equal("Question", frm.Text)
-                  Assert.Equal({"Save the changes?"}, astrTexts(Of Label)(frm))
+                  Dim lblMessage As Label = actlAll(frm).OfType(Of Label).Single()
+                  Assert.True(lblMessage.Text = "Do you want to save the changes you made to the document?" AndAlso lblMessage.Width > 250)
                   Assert.Equal({"Cancel", "OK"}, astrTexts(Of Button)(frm))
                   frm.Close()
               End Sub)
