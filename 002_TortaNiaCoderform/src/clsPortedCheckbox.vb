@@ -32,11 +32,11 @@ Friend Class clsPortedCheckbox
             ' Created first because the objValue setter writes to it. A starting value of True
             ' already raises CheckedChanged and so OnDataChanged.
             chkCheckbox = New CheckBox
-            mctlWindowsControl = chkCheckbox
 
             '- Assign
             objValue = vobjValue
             strCaption = vstrCaption
+            mctlWindowsControl = chkCheckbox
 
         Catch e As Exception
             Throw

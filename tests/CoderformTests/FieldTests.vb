@@ -2,29 +2,6 @@
 Public Class FieldTests
     Inherits clsFormTestBase
 
-    ''' <summary>Runs vdlgShow, then vdlgAction (which must close it) on the window shown, found among the
-    ''' open forms, as Form.ActiveForm stays Nothing under Xvfb with no window manager.</summary>
-    Private Shared Sub Modal(ByVal vdlgShow As Action, ByVal vdlgAction As Action(Of Form))
-        Dim tmrTimer As New Timer With {.Interval = 50}
-        Dim exFailure As Exception = Nothing
-        AddHandler tmrTimer.Tick,
-            Sub()
-                Dim frmShown As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(frm) frm.Visible)
-                If frmShown Is Nothing Then Return
-                tmrTimer.Stop()
-                Try
-                    vdlgAction(frmShown)
-                Catch ex As Exception
-                    exFailure = ex
-                    frmShown.Close()
-                End Try
-            End Sub
-        tmrTimer.Start()
-        vdlgShow()
-        tmrTimer.Dispose()
-        If exFailure IsNot Nothing Then Throw New Exception("Action on the shown form failed", exFailure)
-    End Sub
-
     Private Shared Function astrTexts(Of T As Control)(ByVal vctlRoot As Control) As String()
         Return actlAll(vctlRoot).OfType(Of T).Select(Function(ctl) ctl.Text).OrderBy(Function(str) str).ToArray()
     End Function
@@ -44,7 +21,7 @@ Public Class FieldTests
         objBlock.objAddInteger("No", 5, "No")
         objForm.AddDataControl(objBlock)
         Dim astrLabels As String() = Nothing
-        Modal(Sub() objForm.Expose(True),
+        ExposeModal(objForm,
               Sub(frm)
                   astrLabels = astrTexts(Of Label)(frm)
                   Assert.Single(actlAll(frm).OfType(Of CheckBox), Function(chk) chk.Text = "Alive" AndAlso chk.Checked)
@@ -82,7 +59,7 @@ Public Class FieldTests
         For Each objList As clsUDStringList In aobjLists
             objForm.AddDataControl(objList, True)
         Next
-        Modal(Sub() objForm.Expose(True),
+        ExposeModal(objForm,
               Sub(frm)
                   For Each objList As clsUDStringList In aobjLists
                       Assert.Equal("Green", objList.strValue)
@@ -126,7 +103,7 @@ Public Class FieldTests
         Dim objTable As New clsUDViewSet("People", dtaPeople("Ada", "Grace", "Alan"))
         objForm.AddDataControl(objTable, True)
         Assert.Equal(0, objTable.intSelection)
-        Modal(Sub() objForm.Expose(True),
+        ExposeModal(objForm,
               Sub(frm)
                   Dim lsvTable As ListView = actlAll(frm).OfType(Of ListView).Single()
                   Assert.Equal({"_RecordIndex", "Name", "Age"}, lsvTable.Columns.Cast(Of ColumnHeader).Select(Function(col) col.Text))
@@ -154,7 +131,7 @@ Public Class FieldTests
         For Each objBlock As clsDataBlockList In {objColours, objSizes, objPick, objAddress}
             objForm.AddDataControl(objBlock)
         Next
-        Modal(Sub() objForm.Expose(True),
+        ExposeModal(objForm,
               Sub(frm)
                   Assert.Equal({"Blue", "Green", "M", "One", "Red", "S", "Three", "Two"},
                                actlAll(frm).Where(Function(ctl) TypeOf ctl Is CheckBox OrElse TypeOf ctl Is RadioButton).Select(Function(ctl) ctl.Text).OrderBy(Function(str) str))
@@ -252,7 +229,7 @@ Public Class FieldTests
         objLeaves.AddDataControl(objBlock, "First")
         objLeaves.AddDataControl(New clsCoreStringBlock("Second", "Town", 10, enmBorderStyle.TitleBar, ","), "Second")
         objForm.AddDataControl(objLeaves)
-        Modal(Sub() objForm.Expose(True),
+        ExposeModal(objForm,
               Sub(frm)
                   Dim tclLeaves As TabControl = actlAll(frm).OfType(Of TabControl).Single()
                   Assert.Equal({"First", "Second"}, tclLeaves.TabPages.Cast(Of TabPage).Select(Function(tbp) tbp.Text))
@@ -321,13 +298,13 @@ Public Class FieldTests
         Assert.Equal(New Point(aintX(vintAcross + 1), aintY(vintDown + 1)), lblName.Location)
     End Sub
 
-    ' J17 (OK in blnCoreDialog waits on clsDataForm's close reporting, mended elsewhere)
+    ' J17
     <Fact>
     Public Sub DialogsShowTheirTextsAndButtons()
         Dim objAbout As New clsAboutForm("CoderForm Pods", "About Pods", GetType(clsDataForm).Assembly)
         objAbout.strDescription = "A viewer"
         Dim blnClosedByOK As Boolean
-        Modal(Sub() objAbout.Expose(True),
+        ExposeModal(objAbout,
               Sub(frm)
                   Dim astrShown As String() = astrTexts(Of Label)(frm)
                   For Each strText As String In {"CoderForm Pods", "A viewer", GetType(clsDataForm).Assembly.GetName.FullName, "distribution is prohibited."}
@@ -340,17 +317,19 @@ Public Class FieldTests
               End Sub)
         Assert.True(blnClosedByOK)
         Dim objDialog As New clsCoreDialog()
-        Modal(Sub() objDialog.Show("Do you want to save the changes you made to the document?", "Question"),
-              Sub(frm)
-                  Assert.Equal("Question", frm.Text)
-                  Dim lblMessage As Label = actlAll(frm).OfType(Of Label).Single()
-                  Assert.True(lblMessage.Text = "Do you want to save the changes you made to the document?" AndAlso lblMessage.Width > 250)
-                  Assert.Equal({"Cancel", "OK"}, astrTexts(Of Button)(frm))
-                  frm.Close()
-              End Sub)
-        Dim blnAnswer As Boolean = True
-        Modal(Sub() blnAnswer = blnCoreDialog("Proceed?", "Check"), Sub(frm) actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "Cancel").PerformClick())
-        Assert.False(blnAnswer)
+        OnNextForm(Sub(frm)
+                       Assert.Equal("Question", frm.Text)
+                       Dim lblMessage As Label = actlAll(frm).OfType(Of Label).Single()
+                       Assert.True(lblMessage.Text = "Do you want to save the changes you made to the document?" AndAlso lblMessage.Width > 250)
+                       Assert.Equal({"Cancel", "OK"}, astrTexts(Of Button)(frm))
+                       frm.Close()
+                   End Sub)
+        objDialog.Show("Do you want to save the changes you made to the document?", "Question")
+        For Each strButton As String In {"OK", "Cancel"}
+            OnNextForm(Sub(frm) actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = strButton).PerformClick())
+            Assert.Equal(strButton = "OK", blnCoreDialog("Proceed?", "Check"))
+        Next
+        ThrowFailure()
     End Sub
 
 End Class
