@@ -36,6 +36,25 @@ Public Class ResourceTests
         Assert.Null(objPod.bmpBitmap(enmLib.Undefined))
     End Sub
 
+    ''' <summary>A caller's own pod: a bitmap as wide as the index asked for.</summary>
+    Private Class clsWidthPod
+        Implements IPod
+        Public Function icoIcon(ByVal vintIndex As Integer) As Icon Implements IPod.icoIcon
+            Return Nothing
+        End Function
+        Public Function bmpBitmap(ByVal vintIndex As Integer) As Bitmap Implements IPod.bmpBitmap
+            Return New Bitmap(vintIndex, 4)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub UserPodSuppliesBitmapsByIndex()
+        Dim objList As New clsDataBlockList("Pod", enmBorderStyle.None)
+        Assert.Equal("No user pod is set.", Assert.Throws(Of Exception)(Function() objList.objAddBitmap(7, "Seven", "Seven")).Message)
+        objList.objUserPod = New clsWidthPod
+        Assert.Equal(7, objList.objAddBitmap(7, "Seven", "Seven").bmpPicture.Width)
+    End Sub
+
     <Fact>
     Public Sub CorePodMissingImageGivesErrorText()
         Dim objPod As clsCorePod = mobjManager.objCorePod
