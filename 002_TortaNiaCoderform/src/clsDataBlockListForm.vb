@@ -58,7 +58,34 @@ Public Class clsDataBlockListForm
 
     Public Function objAddAddressLine(ByVal vstrCaption As String, ByVal venmFieldType As enmFieldType) _
      As clsUDString
-
+        ' One text field, its width suited to the type; where enmCONSTRAINT_STRING has the type's
+        ' pattern, a failing value keeps the form open on OK with the pattern's message.
+        Dim intWidth As Integer = 20
+        Dim intPattern As Integer = -1
+        Try
+            Select Case venmFieldType
+                Case enmFieldType.AddressLineLong, enmFieldType.Email, enmFieldType.URL : intWidth = 30
+                Case enmFieldType.PostCodeUK, enmFieldType.ZipCode, enmFieldType.StateUS : intWidth = 10
+                Case enmFieldType.TelephoneInternational, enmFieldType.TelephoneUS : intWidth = 15
+            End Select
+            Select Case venmFieldType
+                Case enmFieldType.PostCodeUK : intPattern = enmCONSTRAINT_STRING.POSTCODE_UK
+                Case enmFieldType.ZipCode : intPattern = enmCONSTRAINT_STRING.ZIPCODE
+                Case enmFieldType.TelephoneInternational : intPattern = enmCONSTRAINT_STRING.TELEPHONE_INTL
+                Case enmFieldType.TelephoneUS : intPattern = enmCONSTRAINT_STRING.TELEPHONE_US
+                Case enmFieldType.Email : intPattern = enmCONSTRAINT_STRING.EMAIL_WEAK
+                Case enmFieldType.Username : intPattern = enmCONSTRAINT_STRING.USERNAME_WEAK
+                Case enmFieldType.Password : intPattern = enmCONSTRAINT_STRING.PASSWORD_WEAK
+                Case enmFieldType.URL : intPattern = enmCONSTRAINT_STRING.URL
+            End Select
+            objAddAddressLine = objAddString(vstrCaption, "", vstrCaption, intWidth, intWidth)
+            If intPattern <> -1 Then
+                objAddAddressLine.objAddDuty(CType(intPattern, enmCONSTRAINT_STRING), _
+                    enmDutyBinding.Validate Or enmDutyBinding.Exit, enmControlState.MessageAlert)
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     '############################################################################################

@@ -298,6 +298,38 @@ Public Class FieldTests
         Assert.Equal(New Point(aintX(vintAcross + 1), aintY(vintDown + 1)), lblName.Location)
     End Sub
 
+    ' J20
+    <Fact>
+    Public Sub AddressLinesGetLabelWidthAndPatternDuty()
+        Dim objForm As New clsDataForm("Address")
+        Dim objBlock As New clsDataBlockListForm("Address")
+        Dim objStreet As clsUDString = objBlock.objAddAddressLine("Street", clsDataBlockListForm.enmFieldType.AddressLineLong)
+        Dim objPost As clsUDString = objBlock.objAddAddressLine("Postcode", clsDataBlockListForm.enmFieldType.PostCodeUK)
+        Dim objPhone As clsUDString = objBlock.objAddAddressLine("Phone", clsDataBlockListForm.enmFieldType.TelephoneUS)
+        objForm.AddDataControl(objBlock)
+        Dim strMessage As String = Nothing
+        ExposeModal(objForm,
+              Sub(frm)
+                  Assert.Equal({"Phone", "Postcode", "Street"}, astrTexts(Of Label)(frm))
+                  Assert.True(objPost.ctlWindowsControl.Width < objPhone.ctlWindowsControl.Width AndAlso objPhone.ctlWindowsControl.Width < objStreet.ctlWindowsControl.Width)
+                  objStreet.ctlWindowsControl.Text = "1 High St"
+                  objPost.ctlWindowsControl.Text = "sw1a 1aa"
+                  objPhone.ctlWindowsControl.Text = "(555) 123-4567"
+                  OnNextForm(Sub(box)
+                                 strMessage = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                 box.Close()
+                             End Sub)
+                  Dim btnOK As Button = actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK")
+                  btnOK.PerformClick()
+                  Assert.True(frm.Visible)
+                  objPost.ctlWindowsControl.Text = "SW1A 1AA"
+                  btnOK.PerformClick()
+              End Sub)
+        Assert.Equal(strRes("MSG_CONSTRAINT_POSTCODE_UK"), strMessage)
+        Assert.False(objForm.blnCancelled)
+        Assert.Equal("1 High St|SW1A 1AA|(555) 123-4567", objForm("Street") & "|" & objForm("Postcode") & "|" & objForm("Phone"))
+    End Sub
+
     ' J17
     <Fact>
     Public Sub DialogsShowTheirTextsAndButtons()
