@@ -111,7 +111,8 @@ Partial Public Class clsAboutForm
             mobjImage.ctlVisual.intBottomPad = 20
 
             objDBLighArea.AddDataControl(mobjImage)
-            mobjText = objDBLighArea.objAddString(vstrText, enmString.Label)
+            mobjText = New clsUDString(vstrText, enmString.Label)
+            objDBLighArea.AddDataControl(mobjText)
             mobjText.ctlVisual.intBottomPad = 20
 
             objDBLText = New clsDataBlockList("", enmBorderStyle.Fixed3D, enmCompactionSet.VeryCompact, enmPositionSet.LeftUpper)
@@ -127,15 +128,15 @@ Partial Public Class clsAboutForm
 
             ' FullName includes name, version, culture and public key token, not just the short
             ' name.
-            mobjApp = objDBLighArea.objAddString(vasmAssembly.GetName.FullName, enmString.Label)
+            mobjApp = New clsUDString(vasmAssembly.GetName.FullName, enmString.Label)
+            objDBLighArea.AddDataControl(mobjApp)
 
             AddDataControl(objDBLighArea)
 
             Dim objSeparator As New clsUDString("", enmString.LabelSeparator)
-            ' Reads the name mobjApp was given as its caption, so this must follow its creation
-            ' above. The width is in separator units of about 5.8 pixels. A 60-character name gives
-            ' 54 units, about 312 pixels.
-            objSeparator.sglDataWidth = mobjApp.strCaption.Length - 6
+            ' Reads mobjApp, so this must follow its creation above. The width is in separator
+            ' units of about 5.8 pixels. A 60-character name gives 54 units, about 312 pixels.
+            objSeparator.sglDataWidth = strApplication.Length - 6
             AddDataControl(objSeparator)
 
 

@@ -31,6 +31,10 @@ Friend Class clsPortedListView
     Private mblnCreated As Boolean
     Private mstrFormat As String
     Private mdtaTable As DataTable
+    ''' <summary>
+    ''' The selection last written, which ctlGenerateControl selects once the rows are there.
+    ''' </summary>
+    Private maintSelection As Integer() = {}
 
 #End Region
 
@@ -62,8 +66,10 @@ Friend Class clsPortedListView
             Dim intCounter As Integer
 
             Try
-                For intCounter = 0 To lsvListView.SelectedIndices.Count - 1
-                    lsvListView.Items(intCounter).Selected = True
+                maintSelection = CType(Value, Integer())
+                ' Items stand in row order, so exactly the given positions end up selected.
+                For intCounter = 0 To lsvListView.Items.Count - 1
+                    lsvListView.Items(intCounter).Selected = (Array.IndexOf(maintSelection, intCounter) >= 0)
                 Next
             Catch e As Exception
                 Throw
@@ -140,6 +146,7 @@ Friend Class clsPortedListView
 
         Try
             FillListView(mdtaTable)
+            objValue = maintSelection
             mblnCreated = True
 
             Return lsvListView

@@ -48,9 +48,7 @@ Friend Class clsPortedListbox
 
                 aintValues = CType(Value, Integer())
                 For Each intCurrentValue In aintValues
-                    ' An index outside the item list throws. SelectionMode stays at the
-                    ' default One until ctlGenerateControl runs, and while it is One each call
-                    ' replaces the last, so only the final index stays selected.
+                    ' An index outside the item list throws.
                     lstListbox.SetSelected(intCurrentValue, True)
                 Next
             Catch
@@ -73,6 +71,8 @@ Friend Class clsPortedListbox
 
             ' The list box must exist before astrGamut fills it and objValue selects in it.
             lstListbox = New ListBox
+            ' Set before objValue selects, so that a multiple selection keeps every index.
+            If mblnMultiSelection Then lstListbox.SelectionMode = SelectionMode.MultiExtended
 
             astrGamut = vastrGamut
             objValue = vintValue

@@ -59,8 +59,11 @@ Public Class FieldTests
         For Each objList As clsUDStringList In aobjLists
             objForm.AddDataControl(objList, True)
         Next
+        Dim objMulti As New clsUDStringList("Multi", {"Red", "Green", "Blue"}, {0, 2})
+        objForm.AddDataControl(objMulti, True)
         ExposeModal(objForm,
               Sub(frm)
+                  Assert.Equal({0, 2}, CType(objMulti.objValueUI, Integer()))
                   For Each objList As clsUDStringList In aobjLists
                       Assert.Equal("Green", objList.strValue)
                       objList.intSelection = 2
@@ -103,20 +106,23 @@ Public Class FieldTests
         Dim objTable As New clsUDViewSet("People", dtaPeople("Ada", "Grace", "Alan"))
         objForm.AddDataControl(objTable, True)
         Assert.Equal(0, objTable.intSelection)
+        objTable.aintSelection = {0, 2}
         ExposeModal(objForm,
               Sub(frm)
                   Dim lsvTable As ListView = actlAll(frm).OfType(Of ListView).Single()
                   Assert.Equal({"_RecordIndex", "Name", "Age"}, lsvTable.Columns.Cast(Of ColumnHeader).Select(Function(col) col.Text))
                   Assert.Equal({"Ada|30", "Grace|31", "Alan|32"}, lsvTable.Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.SubItems(1).Text & "|" & lvi.SubItems(2).Text))
-                  lsvTable.Items(2).Selected = True
-                  lsvTable.Items(0).Selected = True
-                  Assert.Equal({0, 2}, objTable.aintSelection)
-                  objTable.objGamut = dtaPeople("Linus")
-                  Assert.Equal(1, lsvTable.Items.Count)
+                  Assert.Equal({0, 2}, lsvTable.SelectedIndices.Cast(Of Integer))
+                  lsvTable.Items(0).Selected = False
+                  Assert.Equal({2}, objTable.aintSelection)
+                  objTable.objGamut = dtaPeople("Linus", "Ken")
+                  Assert.Equal(2, lsvTable.Items.Count)
                   Assert.Equal(3, lsvTable.Columns.Count)
-                  frm.Close()
+                  objTable.intSelection = 1
+                  Assert.Equal({1}, lsvTable.SelectedIndices.Cast(Of Integer))
+                  actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK").PerformClick()
               End Sub)
-        Assert.Equal(0, objTable.intSelection)
+        Assert.Equal(1, objTable.intSelection)
         Assert.Equal(strErr(enmErrSet.ERR_CAST, "People", ""), Assert.Throws(Of InvalidOperationException)(Sub() objTable.objGamut = "x").Message)
     End Sub
 
@@ -335,13 +341,16 @@ Public Class FieldTests
     Public Sub DialogsShowTheirTextsAndButtons()
         Dim objAbout As New clsAboutForm("CoderForm Pods", "About Pods", GetType(clsDataForm).Assembly)
         objAbout.strDescription = "A viewer"
+        Assert.Equal("CoderForm Pods|" & GetType(clsDataForm).Assembly.GetName.FullName, objAbout.strText & "|" & objAbout.strApplication)
+        objAbout.strText = "Pods Viewer, build 7"
         Dim blnClosedByOK As Boolean
         ExposeModal(objAbout,
               Sub(frm)
                   Dim astrShown As String() = astrTexts(Of Label)(frm)
-                  For Each strText As String In {"CoderForm Pods", "A viewer", GetType(clsDataForm).Assembly.GetName.FullName, "distribution is prohibited."}
+                  For Each strText As String In {"Pods Viewer, build 7", "A viewer", GetType(clsDataForm).Assembly.GetName.FullName, "distribution is prohibited."}
                       Assert.Contains(astrShown, Function(str) str.EndsWith(strText))
                   Next
+                  Assert.DoesNotContain("CoderForm Pods", astrShown)
                   Assert.True(actlAll(frm).OfType(Of clsSeparatorControl).Single().Width > 100)
                   actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK").PerformClick()
                   blnClosedByOK = Not frm.Visible
