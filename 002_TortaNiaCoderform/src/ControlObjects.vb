@@ -109,8 +109,8 @@ Friend Class clsPortedRadioChoice
                 iteRadioButton.Name = CStr(lngCounter)
 
                 iteRadioButton.Text = strItemText
-                ' The extra 20 leaves room beside the measured text for the button's circle.
-                iteRadioButton.Width = intStringWidth(iteRadioButton.Text, iteRadioButton.Font) + 20
+                ' The extra 30 leaves room beside the measured text for the button's circle.
+                iteRadioButton.Width = intStringWidth(iteRadioButton.Text, iteRadioButton.Font) + 30
                 iteRadioButton.Height = iteRadioButton.Font.Height + 3
 
                 AddHandler iteRadioButton.CheckedChanged, AddressOf Me.onSelectedIndexChanged

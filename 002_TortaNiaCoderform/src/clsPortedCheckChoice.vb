@@ -130,9 +130,9 @@ Friend Class clsPortedCheckChoice
 
                    vctlCheckbox.Text = vstrText
 
-                   ' Text width plus a 20-pixel margin, so a 60-pixel label gives an 80-pixel
+                   ' Text width plus a 30-pixel margin, so a 60-pixel label gives a 90-pixel
                    ' checkbox.
-                   vctlCheckbox.Width = intStringWidth(vstrText, vctlCheckbox.Font) + 20
+                   vctlCheckbox.Width = intStringWidth(vstrText, vctlCheckbox.Font) + 30
 
                    AddSingleControl(vctlCheckbox)
 

@@ -61,9 +61,9 @@ Friend Class clsPortedCheckbox
 
             '- Size of control
             strWidest = strWidestString(strCaption, ControlChars.Cr, intLines)   '- Text
-            ' Adds 20 pixels to the measured widest line. Height is (font height + 3) per
+            ' Adds 30 pixels to the measured widest line. Height is (font height + 3) per
             ' line, e.g. 13 gives 16, and two lines give 32.
-            chkCheckbox.Width = (intStringWidth(strWidest, chkCheckbox.Font)) + 20  '- Width
+            chkCheckbox.Width = (intStringWidth(strWidest, chkCheckbox.Font)) + 30  '- Width
             chkCheckbox.Height = ((chkCheckbox.Font.Height + 3) * intLines)   '- Height
 
             '- Return this Checkbox

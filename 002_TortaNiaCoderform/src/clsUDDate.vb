@@ -55,8 +55,8 @@ Public Class clsUDDate
             Select Case venmVisualType
                 Case enmDate.DateTimePickerLongDate
                     objPortedControl = New clsPortedDateTimePicker(vdtmInitialValue, DateTimePickerFormat.Long)
-                    ' The long format needs a wider field than the short one, 19 against 13.
-                    objPortedControl.sglDataWidth = 19
+                    ' The long format needs a wider field than the short one, 36 against 13.
+                    objPortedControl.sglDataWidth = 36
                 Case enmDate.DateTimePickerShortDate
                     objPortedControl = New clsPortedDateTimePicker(vdtmInitialValue, DateTimePickerFormat.Short)
                     objPortedControl.sglDataWidth = 13

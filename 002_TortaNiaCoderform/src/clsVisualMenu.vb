@@ -60,8 +60,9 @@ Class clsVisualMenu
 
 
 	''' <summary>
-	''' OwnerDraw must be True or OnMeasureItem and OnDrawItem never run. The bevel colours are not
-	''' set here, so they stay Color.Empty until the caller assigns them.
+	''' OwnerDraw must be True or OnMeasureItem and OnDrawItem never run; Mono runs OnMeasureItem
+	''' only while a MeasureItem handler is attached, hence MeasureItemHandler. The bevel colours
+	''' are not set here, so they stay Color.Empty until the caller assigns them.
 	''' </summary>
 	Friend Sub New(ByVal Text As String, ByVal EventHandler As EventHandler, ByVal vblnHeaderMenu As Boolean, ByVal Shortcut As Shortcut, ByVal vicoIcon As Icon)
 		MyBase.New(Text, EventHandler, Shortcut)
@@ -88,6 +89,9 @@ Class clsVisualMenu
 
 	End Sub
 
+	Private Sub MeasureItemHandler(ByVal sender As Object, ByVal E As MeasureItemEventArgs) Handles MyBase.MeasureItem
+	End Sub
+
 	Protected Overrides Sub OnMeasureItem(ByVal E As MeasureItemEventArgs)
 		MyBase.OnMeasureItem(E)
 
@@ -100,6 +104,7 @@ Class clsVisualMenu
 				' Headers get 5 of padding; other items get 30 for the bevel and icon column.
 				' Example: text 60.6 wide, CInt gives 61, so a header is 66 and an item 91.
 				E.ItemWidth = CInt(Me.mszeText.Width) + 5
+				E.ItemHeight = CInt(Me.mszeText.Height) + 4
 			Else
 				E.ItemWidth = CInt(Me.mszeText.Width) + 30
 				' Text "-" marks a separator. Its 3-pixel height leaves room for the line drawn at

@@ -6,6 +6,15 @@ Public Class FieldTests
         Return actlAll(vctlRoot).OfType(Of T).Select(Function(ctl) ctl.Text).OrderBy(Function(str) str).ToArray()
     End Function
 
+    ''' <summary>Whether a check box or radio button is as wide as Mono lays out its caption.</summary>
+    Private Shared Function blnCaptionFits(ByVal vctlBox As ButtonBase) As Boolean
+        Dim ctlProbe As ButtonBase = CType(Activator.CreateInstance(vctlBox.GetType()), ButtonBase)
+        ctlProbe.AutoSize = True
+        ctlProbe.Font = vctlBox.Font
+        ctlProbe.Text = vctlBox.Text
+        Return vctlBox.Width >= ctlProbe.PreferredSize.Width
+    End Function
+
     ' J6
     <Fact>
     Public Sub TypedFieldsShowLabelsAndCarryValues()
@@ -24,7 +33,9 @@ Public Class FieldTests
         ExposeModal(objForm,
               Sub(frm)
                   astrLabels = astrTexts(Of Label)(frm)
-                  Assert.Single(actlAll(frm).OfType(Of CheckBox), Function(chk) chk.Text = "Alive" AndAlso chk.Checked)
+                  Assert.Single(actlAll(frm).OfType(Of CheckBox), Function(chk) chk.Text = "Alive" AndAlso chk.Checked AndAlso blnCaptionFits(chk))
+                  Dim dtpBorn As DateTimePicker = CType(objBorn.ctlWindowsControl, DateTimePicker)
+                  Assert.True(dtpBorn.Width >= TextRenderer.MeasureText(dtpBorn.Value.ToLongDateString(), dtpBorn.Font).Width + SystemInformation.VerticalScrollBarWidth)
                   Assert.Single(actlAll(frm).OfType(Of PictureBox))
                   objName.ctlWindowsControl.Text = "Grace"
                   objAge.ctlWindowsControl.Text = "41"
@@ -64,6 +75,7 @@ Public Class FieldTests
         ExposeModal(objForm,
               Sub(frm)
                   Assert.Equal({0, 2}, CType(objMulti.objValueUI, Integer()))
+                  Assert.All(actlAll(frm).Where(Function(ctl) TypeOf ctl Is CheckBox OrElse TypeOf ctl Is RadioButton), Sub(ctl) Assert.True(blnCaptionFits(CType(ctl, ButtonBase)), ctl.Text))
                   For Each objList As clsUDStringList In aobjLists
                       Assert.Equal("Green", objList.strValue)
                       objList.intSelection = 2

@@ -114,6 +114,8 @@ Public Class MenuButtonTests
         objForm.objAddString("Name", "", enmString.Textbox)
         objForm.objAddMenu("File", "Open")("Open").enmIcon = enmMenuIcon.doc_new
         Using frmForm As Form = objForm.frmGenerateForm()
+            frmForm.Show()
+            Application.DoEvents()
             Dim mnuOpen As MenuItem = frmForm.Menu.MenuItems(0).MenuItems(0)
             Assert.Equal(venmStyle <> enmMenuStyleSet.Standard, mnuOpen.OwnerDraw)
             If venmStyle <> enmMenuStyleSet.Standard Then
@@ -121,6 +123,9 @@ Public Class MenuButtonTests
                 Assert.Equal(gcolMenuSelected, mnuVisual.colSelectedColour)
                 Assert.Equal(gcolMenuBevelLeft, mnuVisual.colBevelLeftColour)
                 Assert.Equal(16, mnuVisual.icoIcon.Width)
+                ' Showing lays out the menu bar, which measures its header's text.
+                Dim szeHeader = CType(GetType(clsVisualMenu).GetField("mszeText", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmForm.Menu.MenuItems(0)), SizeF)
+                Assert.True(szeHeader.Height > 0)
             End If
         End Using
     End Sub
