@@ -132,7 +132,7 @@ Public Class FieldTests
                   Assert.Equal(3, lsvTable.Columns.Count)
                   objTable.intSelection = 1
                   Assert.Equal({1}, lsvTable.SelectedIndices.Cast(Of Integer))
-                  actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK").PerformClick()
+                  btnFind(frm, "OK").PerformClick()
               End Sub)
         Assert.Equal(1, objTable.intSelection)
         Assert.Equal(strErr(enmErrSet.ERR_CAST, "People", ""), Assert.Throws(Of InvalidOperationException)(Sub() objTable.objGamut = "x").Message)
@@ -337,7 +337,7 @@ Public Class FieldTests
                                  strMessage = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
                                  box.Close()
                              End Sub)
-                  Dim btnOK As Button = actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK")
+                  Dim btnOK As Button = btnFind(frm, "OK")
                   btnOK.PerformClick()
                   Assert.True(frm.Visible)
                   objPost.ctlWindowsControl.Text = "SW1A 1AA"
@@ -364,7 +364,7 @@ Public Class FieldTests
                   Next
                   Assert.DoesNotContain("CoderForm Pods", astrShown)
                   Assert.True(actlAll(frm).OfType(Of clsSeparatorControl).Single().Width > 100)
-                  actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = "OK").PerformClick()
+                  btnFind(frm, "OK").PerformClick()
                   blnClosedByOK = Not frm.Visible
                   frm.Close()
               End Sub)
@@ -379,7 +379,7 @@ Public Class FieldTests
                    End Sub)
         objDialog.Show("Do you want to save the changes you made to the document?", "Question")
         For Each strButton As String In {"OK", "Cancel"}
-            OnNextForm(Sub(frm) actlAll(frm).OfType(Of Button).Single(Function(btn) btn.Text = strButton).PerformClick())
+            OnNextForm(Sub(frm) btnFind(frm, strButton).PerformClick())
             Assert.Equal(strButton = "OK", blnCoreDialog("Proceed?", "Check"))
         Next
         ThrowFailure()

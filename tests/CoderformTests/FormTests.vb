@@ -9,10 +9,6 @@ Public Class FormTests
         vctlControl.GetType().GetMethod(vstrMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {vobjArg.GetType()}, Nothing).Invoke(vctlControl, {vobjArg})
     End Sub
 
-    Private Shared Function btnFind(ByVal vfrmForm As Form, ByVal vstrText As String) As Button
-        Return actlAll(vfrmForm).OfType(Of Button)().First(Function(b) b.Text = vstrText)
-    End Function
-
     Private Shared Function atxtBoxes(ByVal vfrmForm As Form) As TextBox()
         Return actlAll(vfrmForm).OfType(Of TextBox)().ToArray()
     End Function

@@ -61,6 +61,11 @@ Public MustInherit Class clsFormTestBase
         Return lstControls
     End Function
 
+    ''' <summary>The one button on vfrmForm with the text vstrText.</summary>
+    Protected Shared Function btnFind(ByVal vfrmForm As Form, ByVal vstrText As String) As Button
+        Return actlAll(vfrmForm).OfType(Of Button)().Single(Function(b) b.Text = vstrText)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjManager.Dispose()
     End Sub
