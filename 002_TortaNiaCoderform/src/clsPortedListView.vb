@@ -225,7 +225,9 @@ Friend Class clsPortedListView
             For Each dcoColumn In vdtaTable.Columns
                 colHeader = New ColumnHeader
                 colHeader.Text = dcoColumn.ColumnName
-                intWidth = intGetWidth(dcoColumn.ColumnName)
+                ' Under Mono a header pads its text by 5 pixels each side, so the column is at
+                ' least that wide for the header to show whole.
+                intWidth = Math.Max(intGetWidth(dcoColumn.ColumnName), intStringWidth(dcoColumn.ColumnName, lsvListView.Font) + 10)
                 colHeader.Width = intWidth
                 lsvListView.Columns.Add(colHeader)
                 intTotalWidth = intTotalWidth + intWidth
@@ -261,10 +263,16 @@ Friend Class clsPortedListView
     End Sub
 
     Private Sub SetSize(ByVal vintRows As Integer, ByVal vintPixelWidth As Integer)
+        Dim recFirstRow As Rectangle
 
         Try
+            ' Under Mono a row and the header are taller than the font allows for: the first
+            ' row's bounds give both, its top being the header's height. Mono's grid lines also
+            ' take 2 pixels below the last row.
+            If lsvListView.Items.Count > 0 Then recFirstRow = lsvListView.Items(0).Bounds
+
             ' A height of -1 becomes one row per table row. For example, 25 rows with a
-            ' maximum of 15 and a 13-pixel font give 15 × 15 + 16 = 241 pixels.
+            ' maximum of 15 and a 13-pixel font give at least 15 × 15 + 16 = 241 pixels.
             If CInt(sglDataHeight) = -1 Then
                 sglDataHeight = vintRows
             End If
@@ -277,7 +285,8 @@ Friend Class clsPortedListView
 
             ' A 20-pixel margin is added beyond the summed column widths.
             lsvListView.Width = vintPixelWidth + 20
-            lsvListView.Height = CInt((lsvListView.Font.Height + 2) * sglDataHeight) + 16
+            lsvListView.Height = CInt(Math.Max(lsvListView.Font.Height + 2, recFirstRow.Height) * sglDataHeight) + _
+                Math.Max(16, recFirstRow.Top + mintBORDER_HEIGHT + 2)
         Catch e As Exception
             Throw
         End Try

@@ -88,8 +88,9 @@ Friend Class clsPortedListbox
 
     Protected Overrides Sub SetControlSize(ByVal vstrWidest As String)
 
-        ' Rows times font height plus 5. For example, 4 rows at 13 pixels give 57 pixels.
-        lstListbox.Height = CInt(lstListbox.Font.Height * sglDataHeight) + 5
+        ' Rows times item height plus 5. For example, 4 rows at 13 pixels give 57 pixels. The
+        ' item height is the font height on Windows, and a pixel more under Mono.
+        lstListbox.Height = CInt(lstListbox.ItemHeight * sglDataHeight) + 5
         lstListbox.Width = CInt(intStringWidth(vstrWidest, lstListbox.Font) + 20)
 
     End Sub

@@ -76,6 +76,9 @@ Public Class FieldTests
               Sub(frm)
                   Assert.Equal({0, 2}, CType(objMulti.objValueUI, Integer()))
                   Assert.All(actlAll(frm).Where(Function(ctl) TypeOf ctl Is CheckBox OrElse TypeOf ctl Is RadioButton), Sub(ctl) Assert.True(blnCaptionFits(CType(ctl, ButtonBase)), ctl.Text))
+                  For Each lstBox As ListBox In {aobjLists(0).ctlWindowsControl, aobjLists(1).ctlWindowsControl}
+                      Assert.True(lstBox.ClientSize.Height >= lstBox.ItemHeight * lstBox.Items.Count, "every row shows")
+                  Next
                   For Each objList As clsUDStringList In aobjLists
                       Assert.Equal("Green", objList.strValue)
                       objList.intSelection = 2
@@ -125,6 +128,9 @@ Public Class FieldTests
                   Assert.Equal({"_RecordIndex", "Name", "Age"}, lsvTable.Columns.Cast(Of ColumnHeader).Select(Function(col) col.Text))
                   Assert.Equal({"Ada|30", "Grace|31", "Alan|32"}, lsvTable.Items.Cast(Of ListViewItem).Select(Function(lvi) lvi.SubItems(1).Text & "|" & lvi.SubItems(2).Text))
                   Assert.Equal({0, 2}, lsvTable.SelectedIndices.Cast(Of Integer))
+                  ' Every row shows, with the 2 pixels that Mono's grid lines take below it, and every header whole.
+                  Assert.True(lsvTable.Items(2).Bounds.Bottom + 2 <= lsvTable.ClientSize.Height, "every row shows")
+                  Assert.All(lsvTable.Columns.Cast(Of ColumnHeader).Skip(1), Sub(col) Assert.True(col.Width >= TextRenderer.MeasureText(col.Text, lsvTable.Font).Width, col.Text))
                   lsvTable.Items(0).Selected = False
                   Assert.Equal({2}, objTable.aintSelection)
                   objTable.objGamut = dtaPeople("Linus", "Ken")
