@@ -138,6 +138,9 @@ Class clsVisualMenu
 		Dim sngTextTop As Single
 
 		Try
+			' Mono asks a hidden item to draw itself too; Windows never does.
+			If Not Me.Visible Then Return
+
 			'if the header for this menu or separator, then paint the header
 			If Me.mblnHeaderMenu = True Then
 				Me.OnDrawItemHeader(E)

@@ -10,6 +10,17 @@ Public Class MenuButtonTests
         Return vobjBlock.objDataControlCollection.Cast(Of clsDataControl).Select(Function(obj) obj.strTag).ToArray()
     End Function
 
+    ''' <summary>Whether the owner-drawn item paints anything when asked to draw itself.</summary>
+    Private Shared Function blnDraws(ByVal vmnuItem As MenuItem) As Boolean
+        Using bmpCanvas As New Bitmap(40, 20)
+            Using grfCanvas As Graphics = Graphics.FromImage(bmpCanvas)
+                GetType(clsVisualMenu).GetMethod("OnDrawItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(vmnuItem,
+                    {New DrawItemEventArgs(grfCanvas, SystemFonts.MenuFont, New Rectangle(0, 0, 40, 20), 0, DrawItemState.None)})
+            End Using
+            Return bmpCanvas.GetPixel(1, 1).A <> 0
+        End Using
+    End Function
+
     <Fact>
     Public Sub MenusOnFormAndFieldReportClicksByTag()
         Dim objForm As New clsDataForm("Menus")
@@ -132,6 +143,7 @@ Public Class MenuButtonTests
 
     <Fact>
     Public Sub SetStateEnablesDisablesShowsAndHidesTheSubtree()
+        mobjManager.enmMenuStyle = enmMenuStyleSet.Blues
         Dim objForm As New clsDataForm("State")
         objForm.objAddString("Name", "", enmString.Textbox)
         Dim objFile As clsDataMenu = objForm.objAddMenu("File", "Open,Exit")
@@ -143,7 +155,10 @@ Public Class MenuButtonTests
             Assert.Equal({False, False, True}, {mnuFile.Enabled, mnuFile.MenuItems(0).Enabled, mnuFile.MenuItems(1).Enabled})
             objFile.SetState(enmControlState.NotVisible)
             Assert.False(mnuFile.Visible OrElse mnuFile.MenuItems(0).Visible)
+            ' Mono asks hidden owner-drawn items to draw: they leave nothing.
+            Assert.False(blnDraws(mnuFile) OrElse blnDraws(mnuFile.MenuItems(0)))
             objFile.SetState(enmControlState.Visible)
+            Assert.True(blnDraws(mnuFile) AndAlso blnDraws(mnuFile.MenuItems(0)))
             objFile.SetState(enmControlState.Enabled)
             Assert.True(mnuFile.Visible AndAlso mnuFile.Enabled AndAlso mnuFile.MenuItems(0).Enabled)
         End Using
