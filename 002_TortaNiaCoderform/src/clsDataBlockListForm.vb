@@ -66,7 +66,6 @@ Public Class clsDataBlockListForm
             Select Case venmFieldType
                 Case enmFieldType.AddressLineLong, enmFieldType.Email, enmFieldType.URL : intWidth = 30
                 Case enmFieldType.PostCodeUK, enmFieldType.ZipCode, enmFieldType.StateUS : intWidth = 10
-                Case enmFieldType.TelephoneInternational, enmFieldType.TelephoneUS : intWidth = 15
             End Select
             Select Case venmFieldType
                 Case enmFieldType.PostCodeUK : intPattern = enmCONSTRAINT_STRING.POSTCODE_UK

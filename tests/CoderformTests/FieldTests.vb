@@ -338,7 +338,12 @@ Public Class FieldTests
                   Assert.True(objPost.ctlWindowsControl.Width < objPhone.ctlWindowsControl.Width AndAlso objPhone.ctlWindowsControl.Width < objStreet.ctlWindowsControl.Width)
                   objStreet.ctlWindowsControl.Text = "1 High St"
                   objPost.ctlWindowsControl.Text = "sw1a 1aa"
-                  objPhone.ctlWindowsControl.Text = "(555) 123-4567"
+                  ' Typed key by key, so that the box's MaxLength applies as it does to a person.
+                  For Each chrKey As Char In "1 (555) 123-4567"
+                      GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objPhone.ctlWindowsControl,
+                          {Message.Create(objPhone.ctlWindowsControl.Handle, &H102, New IntPtr(AscW(chrKey)), IntPtr.Zero)})
+                  Next
+                  Assert.Equal("1 (555) 123-4567", objPhone.ctlWindowsControl.Text)
                   OnNextForm(Sub(box)
                                  strMessage = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
                                  box.Close()
@@ -351,7 +356,7 @@ Public Class FieldTests
               End Sub)
         Assert.Equal(strRes("MSG_CONSTRAINT_POSTCODE_UK"), strMessage)
         Assert.False(objForm.blnCancelled)
-        Assert.Equal("1 High St|SW1A 1AA|(555) 123-4567", objForm("Street") & "|" & objForm("Postcode") & "|" & objForm("Phone"))
+        Assert.Equal("1 High St|SW1A 1AA|1 (555) 123-4567", objForm("Street") & "|" & objForm("Postcode") & "|" & objForm("Phone"))
     End Sub
 
     ' J17
