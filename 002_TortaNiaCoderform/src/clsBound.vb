@@ -160,12 +160,12 @@ Friend Class clsBound
 			intHorizontalHeight = intHeight
 			dblHorizontal = CDbl(intHorizontalHeight) / CDbl(intHorizontalWidth)
 			If (Math.Abs(dblVertical - dblAspect) < Math.Abs(dblHorizontal - dblAspect)) Then
-				' The new box reads this box's size before the next lines enlarge it.
-				objNewBox = New clsBound(intX, intHeight, intWidth, vobjBox.intHeight)
+				' The new box reads this box's corner and size before the next lines enlarge it.
+				objNewBox = New clsBound(intX, intY + intHeight, intWidth, vobjBox.intHeight)
 				intHeight = intVerticalHeight
 				intWidth = Math.Max(vobjBox.intWidth, intWidth)
 			Else
-				objNewBox = New clsBound(intWidth, intY, vobjBox.intWidth, intHeight)
+				objNewBox = New clsBound(intX + intWidth, intY, vobjBox.intWidth, intHeight)
 				intWidth = intHorizontalWidth
 				intHeight = Math.Max(vobjBox.intHeight, intHeight)
 			End If

@@ -179,7 +179,7 @@ Public Class clsConstraintNumeric
     End Sub
 
     Private Function blnValidateInteger(ByVal vstrValue As String) As Boolean
-        Dim i As Integer, intNumber As Integer
+        Dim i As Integer, dblNumber As Double
         Dim strChar As String
         Dim blnNegative As Boolean
 
@@ -204,13 +204,13 @@ Public Class clsConstraintNumeric
                 If Not IsNumeric(strChar) Then Return False
             Next
 
-            ' The digits are converted before the sign is applied, so the digits alone must fit in
-            ' Integer. Otherwise CInt throws and the exception propagates.
-            intNumber = CInt(vstrValue)
-            If blnNegative Then intNumber = -intNumber
+            ' The digits are converted as a Double, so a number beyond Integer's range is
+            ' compared with the bounds and rejected like any other.
+            dblNumber = CDbl(vstrValue)
+            If blnNegative Then dblNumber = -dblNumber
 
             ' Bounds are inclusive. With bounds 1 to 5, "7" returns False, or True when inverted.
-            If intNumber < mdblMin OrElse intNumber > mdblMax Then
+            If dblNumber < mdblMin OrElse dblNumber > mdblMax Then
                 Return mblnInvert
             Else
                 Return Not mblnInvert
@@ -225,8 +225,9 @@ Public Class clsConstraintNumeric
 
         Try
             If vstrValue = "" Then Return blnAllowNull
-            ' CDbl parses with the current culture. Text it cannot parse throws instead of
-            ' returning False. There is no Trim here, and only exactly "" counts as empty.
+            ' CDbl parses with the current culture. Text it cannot parse is rejected. There is no
+            ' Trim here, and only exactly "" counts as empty.
+            If Not IsNumeric(vstrValue) Then Return False
             dblNumber = CDbl(vstrValue)
 
             If dblNumber < mdblMin OrElse dblNumber > mdblMax Then

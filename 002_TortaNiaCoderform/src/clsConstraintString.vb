@@ -84,7 +84,7 @@ Public Class clsConstraintString
 
                 Case enmCONSTRAINT_STRING.ZIPCODE
                     strMessage = strRes("MSG_CONSTRAINT_ZIPCODE")
-                    mstrPattern = "^\d{5}-\d{4}|\d{5}$"
+                    mstrPattern = "^(\d{5}-\d{4}|\d{5})$"
 
                 Case enmCONSTRAINT_STRING.USERNAME_WEAK
                     strMessage = strRes("MSG_CONSTRAINT_USERNAME_WEAK")
@@ -98,7 +98,7 @@ Public Class clsConstraintString
 
                 Case enmCONSTRAINT_STRING.URL
                     strMessage = strRes("MSG_CONSTRAINT_URL")
-                    mstrPattern = "(http://)*([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?"
+                    mstrPattern = "^(https?://)*([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?$"
 
             End Select
 

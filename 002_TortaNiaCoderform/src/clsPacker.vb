@@ -120,8 +120,8 @@ Friend Class clsPacker
             '- Initialise
             robjBoundingBox = New clsBound
 
-            '- Set up the initial list size
-            robjBoundingBox = vcolVisuals(0).objNeighbourhood
+            '- Set up the initial list size; with no fixed visuals the box stays empty at (0,0).
+            If vcolVisuals.Count > 0 Then robjBoundingBox = vcolVisuals(0).objNeighbourhood
 
             '- Cycle through the list of controls
             For Each objVisual As clsVisual In vcolVisuals
@@ -142,20 +142,20 @@ Friend Class clsPacker
                     intControlCount = 1
                     '- Increment the offset by our current guess at the end of the row.
                     Select Case venmDirection
-                        ' The step to the next row or column is the size of the visual that
-                        ' starts it, not of the largest in the finished row.
+                        ' The next row or column starts past the far edge of all the rows so
+                        ' far, so the largest visual in the finished row sets the step.
                         Case enmDirectionSet.TopDown
                             intYOffset = 0
-                            intXOffset += objVisual.objNeighbourhood.intWidth
+                            intXOffset = robjBoundingBox.intX + robjBoundingBox.intWidth
                         Case enmDirectionSet.BottomUp
                             intYOffset = 0
-                            intXOffset += objVisual.objNeighbourhood.intWidth
+                            intXOffset = robjBoundingBox.intX + robjBoundingBox.intWidth
                         Case enmDirectionSet.LeftRight
                             intXOffset = 0
-                            intYOffset += objVisual.objNeighbourhood.intHeight
+                            intYOffset = robjBoundingBox.intY + robjBoundingBox.intHeight
                         Case enmDirectionSet.RightLeft
                             intXOffset = 0
-                            intYOffset += objVisual.objNeighbourhood.intHeight
+                            intYOffset = robjBoundingBox.intY + robjBoundingBox.intHeight
                     End Select
                 Else
                     '- continue row as normal
@@ -171,15 +171,15 @@ Friend Class clsPacker
                         intYOffset += objVisual.objNeighbourhood.intHeight
                     Case enmDirectionSet.BottomUp
                         ' BottomUp and RightLeft use negative offsets, growing up or left from
-                        ' the origin. PlaceControls later shifts them back to positive
-                        ' coordinates.
-                        objVisual.MoveParty(intXOffset, -intYOffset, False, 0, 0)
+                        ' the origin, each visual ending where the one before starts.
+                        ' PlaceControls later shifts them back to positive coordinates.
+                        objVisual.MoveParty(intXOffset, -(intYOffset + objVisual.objNeighbourhood.intHeight), False, 0, 0)
                         intYOffset += objVisual.objNeighbourhood.intHeight
                     Case enmDirectionSet.LeftRight
                         objVisual.MoveParty(intXOffset, intYOffset, False, 0, 0)
                         intXOffset += objVisual.objNeighbourhood.intWidth
                     Case enmDirectionSet.RightLeft
-                        objVisual.MoveParty(-intXOffset, intYOffset, False, 0, 0)
+                        objVisual.MoveParty(-(intXOffset + objVisual.objNeighbourhood.intWidth), intYOffset, False, 0, 0)
                         intXOffset += objVisual.objNeighbourhood.intWidth
                 End Select
 

@@ -116,10 +116,10 @@ Friend Class clsPortedCombobox
         sglDataHeight = 1
 
         ' A width of -1 means the width is taken from the widest gamut entry, capped at
-        ' sglDataWidthMax.
+        ' sglDataWidthMax unless that is still -1, unset.
         If CInt(sglDataWidth) = -1 Then
             rstrWidestString = strWidestElement(mstrGamut, sglDataWidth)
-            If sglDataWidth > sglDataWidthMax Then
+            If CInt(sglDataWidthMax) <> -1 AndAlso sglDataWidth > sglDataWidthMax Then
                 sglDataWidth = sglDataWidthMax
                 ' The measured string is cut to the cap, so a 40-character entry with a cap of
                 ' 25 is sized by its first 25 characters.

@@ -98,7 +98,8 @@ Friend MustInherit Class clsPortedListboxBase
 
            If CInt(sglDataWidth) = -1 Then
                rstrWidestString = strWidestElement(mstrGamut, sglDataWidth)
-               If sglDataWidth > sglDataWidthMax Then
+               ' A maximum still at -1 is unset and caps nothing.
+               If CInt(sglDataWidthMax) <> -1 AndAlso sglDataWidth > sglDataWidthMax Then
                    sglDataWidth = sglDataWidthMax
                    ' The measured string is cut to the capped character count, so the width
                    ' follows the cap.

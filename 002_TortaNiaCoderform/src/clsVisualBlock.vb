@@ -86,7 +86,7 @@ Public Class clsVisualBlock
 
         AddWithMargins(uscContainer)
 
-        uscContainer.ResumeLayout(False)
+        ctlWindowsControl.ResumeLayout(False)
 
       End If
 
@@ -154,8 +154,8 @@ Public Class clsVisualBlock
 
   ''' <summary>
   ''' Lays visuals out one after another along the direction. A new line starts when mintListLength
-  ''' items are in the current line (0 means no limit) or when a visual has blnCR. Index 0 is read
-  ''' first, so at least one visual is required.
+  ''' items are in the current line (0 means no limit) or when a visual has blnCR. With no visuals
+  ''' the box stays empty at the origin.
   ''' </summary>
   Private Sub RowPacker(ByVal vcolVisuals As clsVisualCollection, ByVal venmDirection As enmDirectionSet, ByRef robjBoundingBox As clsBound)
 
@@ -166,7 +166,7 @@ Public Class clsVisualBlock
 
     Try
       robjBoundingBox = New clsBound
-      robjBoundingBox = vcolVisuals(0).objNeighbourhood
+      If vcolVisuals.Count > 0 Then robjBoundingBox = vcolVisuals(0).objNeighbourhood
 
       For Each cvisVisual As clsVisual In vcolVisuals
         bndBox = cvisVisual.objNeighbourhood
@@ -207,9 +207,9 @@ Public Class clsVisualBlock
             intY = intY + cvisVisual.objNeighbourhood.intHeight
 
           Case enmDirectionSet.BottomUp
-            ' BottomUp and RightLeft grow in the negative direction. PlaceControls later shifts
-            ' everything back to the origin.
-            cvisVisual.MoveParty(intX, -intY, False)
+            ' BottomUp and RightLeft grow in the negative direction, each visual ending where the
+            ' one before starts. PlaceControls later shifts everything back to the origin.
+            cvisVisual.MoveParty(intX, -(intY + cvisVisual.objNeighbourhood.intHeight), False)
             intY = intY + cvisVisual.objNeighbourhood.intHeight
 
           Case enmDirectionSet.LeftRight
@@ -217,7 +217,7 @@ Public Class clsVisualBlock
             intX = intX + cvisVisual.objNeighbourhood.intWidth
 
           Case enmDirectionSet.RightLeft
-            cvisVisual.MoveParty(-intX, intY, False)
+            cvisVisual.MoveParty(-(intX + cvisVisual.objNeighbourhood.intWidth), intY, False)
             intX = intX + cvisVisual.objNeighbourhood.intWidth
         End Select
 

@@ -33,6 +33,7 @@ Public Class clsVisualForm : Inherits System.Windows.Forms.Form
 					Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
 					Me.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
 			End Select
+			Me.ResumeLayout(False)
 
 		Catch expError As Exception
 			Throw

@@ -96,6 +96,10 @@ Public Class FieldTests
                   frm.Close()
               End Sub)
         Assert.Equal("Red", aobjLists(3).strValue)
+        ' A list control with its maximum width still unset is sized by its widest entry.
+        For Each objControl As clsPortedControl In {New clsPortedCombobox({"Red", "Green"}, 0), New clsPortedListbox({"Red", "Green"}, {0}, False)}
+            Assert.True(objControl.ctlGenerateControl().Width > intStringWidth("Green", objControl.ctlWindowsControl.Font))
+        Next
         Assert.Equal(1, aobjLists(5).intSelection)
         Assert.Equal(strErr(enmErrSet.ERR_CAST, "ListBox", ""), Assert.Throws(Of InvalidOperationException)(Sub() aobjLists(0).objGamut = 5).Message)
         Assert.Throws(Of InvalidOperationException)(Sub() aobjLists(0).strValue = "Red")
@@ -197,10 +201,10 @@ Public Class FieldTests
     <InlineData(enmCONSTRAINT_STRING.ALPHA, "Ada King", "Ada2")>
     <InlineData(enmCONSTRAINT_STRING.NUMERIC, "-12.5", "12a5b")>
     <InlineData(enmCONSTRAINT_STRING.ALPHANUMERIC, "Ada2", "Ada 2")>
-    <InlineData(enmCONSTRAINT_STRING.ZIPCODE, "12345-6789", "1234")>
+    <InlineData(enmCONSTRAINT_STRING.ZIPCODE, "12345-6789", "12345-67890")>
     <InlineData(enmCONSTRAINT_STRING.USERNAME_WEAK, "adaking", "ada1king")>
     <InlineData(enmCONSTRAINT_STRING.PASSWORD_WEAK, "s3cret!", "s3c ret")>
-    <InlineData(enmCONSTRAINT_STRING.URL, "http://example.org/a?b=1", "example")>
+    <InlineData(enmCONSTRAINT_STRING.URL, "https://example.org/a?b=1", "see example.org!")>
     Public Sub StringPatternsPassGoodAndFailBadText(ByVal venmPattern As enmCONSTRAINT_STRING, ByVal vstrGood As String, ByVal vstrBad As String)
         Dim objConstraint As New clsConstraintString(venmPattern)
         Assert.True(objConstraint.blnIsValid(vstrGood))
@@ -216,11 +220,11 @@ Public Class FieldTests
         Assert.True(objOutside.blnIsValid(0) AndAlso Not objOutside.blnIsValid(1) AndAlso Not objOutside.blnIsValid(10))
         Assert.Equal("Not 1 to 10", objOutside.strMessage)
         Dim objReal As New clsConstraintNumeric(0.5, 2.5)
-        Assert.True(objReal.blnIsValid("2.5") AndAlso Not objReal.blnIsValid("2.6"))
+        Assert.True(objReal.blnIsValid("2.5") AndAlso Not objReal.blnIsValid("2.6") AndAlso Not objReal.blnIsValid("two"))
         Dim objOrNull As New clsConstraintNumeric(enmCONSTRAINT_NUMERIC.POSITIVE_INTEGER_OR_NULL)
         Dim objPositive As New clsConstraintNumeric(enmCONSTRAINT_NUMERIC.POSITIVE_INTEGER)
         Assert.True(objOrNull.blnIsValid("") AndAlso objPositive.blnIsValid("0"))
-        Assert.False(objPositive.blnIsValid("") OrElse objPositive.blnIsValid("-1") OrElse objPositive.blnIsValid("-") OrElse objPositive.blnIsValid("1x"))
+        Assert.False(objPositive.blnIsValid("") OrElse objPositive.blnIsValid("-1") OrElse objPositive.blnIsValid("-") OrElse objPositive.blnIsValid("1x") OrElse objPositive.blnIsValid("99999999999"))
         Dim objCount As New clsConstraintStringList(1, 2, "")
         Assert.True(objCount.blnIsValid(New Integer() {4}) AndAlso Not objCount.blnIsValid(New Integer() {0, 1, 2}))
         Assert.Equal("Choose from 1 to 2 entries.", objCount.strMessage)
@@ -266,6 +270,41 @@ Public Class FieldTests
                      aobjFields.Select(Function(objField) objField.ctlWindowsControl.Location))
         Assert.Equal(strErr(enmErrSet.ERR_DATA_CONTROL_NOT_STATIC, "D", ""),
                      Assert.Throws(Of InvalidOperationException)(Sub() aobjFields(3).Locate(aobjFields(0), enmPositionSet.BottomLeft)).Message)
+    End Sub
+
+    ''' <summary>A packer's visual over a button of the given size.</summary>
+    Private Shared Function visButton(ByVal vintWidth As Integer, ByVal vintHeight As Integer) As clsVisual
+        Return New clsVisual With {.ctlWindowsControl = New Button With {.Size = New Size(vintWidth, vintHeight)}}
+    End Function
+
+    <Fact>
+    Public Sub DirectionsStackVisualsOfAnySizeWithoutOverlap()
+        Dim objBelow As clsBound = New clsBound(10, 20, 100, 50).objExtension(New clsBound(100, 50))
+        Dim objBeside As clsBound = New clsBound(10, 20, 100, 200).objExtension(New clsBound(100, 200))
+        Assert.Equal("10,70|110,20", objBelow.intX & "," & objBelow.intY & "|" & objBeside.intX & "," & objBeside.intY)
+        Dim objPacker As New clsPacker
+        Assert.Equal(0, objPacker.Pack(New clsVisualCollection, enmDirectionSet.TopDown, 0).intWidth)
+        For Each enmDirection As enmDirectionSet In {enmDirectionSet.LeftRight, enmDirectionSet.BottomUp, enmDirectionSet.RightLeft}
+            Dim colVisuals As New clsVisualCollection
+            Dim avisButtons As clsVisual() = {visButton(30, 20), visButton(60, 40), visButton(60, 20)}
+            For Each visEach As clsVisual In avisButtons
+                colVisuals.Add(visEach)
+            Next
+            objPacker.Pack(colVisuals, enmDirection, 2)
+            Dim arecPlaced As Rectangle() = avisButtons.Select(Function(vis) vis.ctlWindowsControl.Bounds).ToArray()
+            Assert.False(arecPlaced(0).IntersectsWith(arecPlaced(1)) OrElse arecPlaced(1).IntersectsWith(arecPlaced(2)) OrElse arecPlaced(0).IntersectsWith(arecPlaced(2)), enmDirection.ToString)
+        Next
+        For Each enmDirection As enmDirectionSet In {enmDirectionSet.BottomUp, enmDirectionSet.RightLeft}
+            Dim objBlock As New clsDataBlockList("Stack", enmBorderStyle.None, enmCompactionSet.None)
+            objBlock.enmDirection = enmDirection
+            Dim ctlShort As Control = objBlock.objAddBoolean("Short").ctlWindowsControl
+            Dim ctlLong As Control = objBlock.objAddBoolean("A much longer" & vbCr & "caption").ctlWindowsControl
+            objBlock.ctlGenerateControl()
+            Assert.False(ctlShort.Bounds.IntersectsWith(ctlLong.Bounds), enmDirection.ToString)
+        Next
+        Dim objFixedOnly As New clsDataBlockList("Fixed", enmBorderStyle.None, enmCompactionSet.None)
+        objFixedOnly.objAddBoolean("Alone").Fix(enmPositionSet.TopRight)
+        Assert.True(objFixedOnly.ctlGenerateControl().Width > 0)
     End Sub
 
     <Theory>

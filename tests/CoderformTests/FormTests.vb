@@ -37,6 +37,10 @@ Public Class FormTests
         AddHandler objForm.evtVisualClosed, Sub(s, e) lstClosed.Add(e.blnCancelled)
         ExposeModal(objForm, Sub(frm)
                               Assert.Equal("Person", frm.Text)
+                              ' The form lays out what it holds: a docked control fills it.
+                              Dim pnlFill As New Panel With {.Dock = DockStyle.Fill}
+                              frm.Controls.Add(pnlFill)
+                              Assert.Equal(frm.ClientSize, pnlFill.Size)
                               atxtBoxes(frm)(0).Text = "Bea"
                               atxtBoxes(frm)(1).Text = "37"
                               btnFind(frm, "OK").PerformClick()
