@@ -15,6 +15,7 @@ Public Class clsCoderFormManager : Implements IDisposable
 
 #Region " CLASS "
     Private mobjHDCFix As clsHDCFix
+    Private mctlGraphicsSource As Control
 #End Region 'CLASS
 
 #End Region 'FIELDS
@@ -108,7 +109,8 @@ Public Class clsCoderFormManager : Implements IDisposable
         End If
 
         'SUPPORTS PRE-Jitted code
-        ggphGraphics = New Control().CreateGraphics()
+        mctlGraphicsSource = New Control()
+        ggphGraphics = mctlGraphicsSource.CreateGraphics()
 
         ' ResourceManager does not check the base name here. A wrong name only fails when a
         ' string is first looked up.
@@ -209,6 +211,7 @@ Public Class clsCoderFormManager : Implements IDisposable
 
             'SUPPORTS Pre-Jitted code
             ggphGraphics.Dispose()
+            mctlGraphicsSource.Dispose()
 
         End If
 

@@ -194,7 +194,7 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
                     'no caption: don't add a label
                 Case Else
                     'add a label
-                    objLabel = New clsUDString(strCaption, strCaption, strTag, -1, -2, enmString.Label)
+                    objLabel = New clsUDString(strCaption, strCaption, vobjLabelledControl.strTag, -1, -2, enmString.Label)
                     ' The label is located before it is added, while the labelled control is
                     ' already in the collection.
                     objLabel.Locate(vobjLabelledControl, enmLabelPosition)

@@ -122,7 +122,7 @@ Public Class clsDutyAction
 					Else
 						objTarget.SetState(enmControlState.NotFocused)
 					End If
-				Case enmControlState.Selected
+				Case enmControlState.Selected, enmControlState.NotSelected
 					If vblnDoIt = (enmAction = enmControlState.Selected) Then
 						objTarget.SetState(enmControlState.Selected)
 					Else

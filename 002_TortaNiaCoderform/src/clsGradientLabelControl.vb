@@ -213,6 +213,7 @@ Public Class clsGradientLabelControl
 
             '- Paint The Form With The Gradient Brush
             e.Graphics.FillRectangle(mbshGBrush, rct)
+            mbshGBrush.Dispose()
 
             '''''''''''''''''''''''''''''''''
             '' Paint the (caption) text 

@@ -100,14 +100,13 @@ Friend Class clsPortedButton
             Else
                 intTotalWidth = CInt(mbtnButton.Font.SizeInPoints * 0.8 * Me.sglDataWidth) + 18
             End If
-            If Me.sglDataWidth > Me.sglDataWidthMax Then intTotalWidth = CInt(mbtnButton.Font.SizeInPoints * 0.8 * Me.sglDataWidth) + 18
+            If Me.sglDataWidth > Me.sglDataWidthMax Then intTotalWidth = CInt(mbtnButton.Font.SizeInPoints * 0.8 * Me.sglDataWidthMax) + 18
 
             '- Height
             If CInt(Me.sglDataHeight) = -1 Then
                 Me.sglDataHeight = intLines
             End If
-            ' A height above the maximum is clamped to it. The width check above recomputes
-            ' from the character formula instead.
+            ' A height above the maximum is clamped to it, as the width is above.
             If Me.sglDataHeight > Me.sglDataHeightMax Then Me.sglDataHeight = Me.sglDataHeightMax
 
             ' For example, a font height of 13 and two lines give CInt(13 × 2 × 1.1) + 10 = 39

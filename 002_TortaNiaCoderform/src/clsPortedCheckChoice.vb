@@ -15,9 +15,9 @@ Friend Class clsPortedCheckChoice
 
        Protected Friend Overrides Property objValue() As Object
            Get
-               ' Buffer of 51 slots (0 to 50). It is trimmed below to the number of boxes
+               ' One slot per control on the canvas. It is trimmed below to the number of boxes
                ' actually found checked.
-               Dim aintValue(50) As Integer
+               Dim aintValue(mctlCanvas.Controls.Count) As Integer
                Dim vobjControl As CheckBox
                Dim intCounter As Integer
 

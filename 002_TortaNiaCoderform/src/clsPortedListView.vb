@@ -311,7 +311,8 @@ Friend Class clsPortedListView
             intField = mstrFormat.IndexOf(strField)
             If intField <> -1 Then
                 intColon = mstrFormat.IndexOf(":", intField + strField.Length)
-                If intColon <> -1 Then
+                ' Only a colon right after the name holds this field's width.
+                If intColon = intField + strField.Length Then
                     intComma = mstrFormat.IndexOf(",", intColon)
                     ' Takes the digits between ":" and the next comma. For example,
                     ' ",name,:20,age," gives "20". CInt throws if they are not numeric.

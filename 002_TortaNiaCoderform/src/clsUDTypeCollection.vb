@@ -30,6 +30,14 @@ Friend Class clsUDTypeCollection
         End Try
     End Sub
     '********************************************************************
+    ' Clear and RemoveAt drop the tags of the removed controls, so they can be added again.
+    Protected Overrides Sub OnClearComplete()
+        Me.mstrKeys = mstrDELIMITER
+    End Sub
+    Protected Overrides Sub OnRemoveComplete(ByVal vintIndex As Integer, ByVal vobjValue As Object)
+        Me.mstrKeys = Replace(Me.mstrKeys, mstrDELIMITER & CType(vobjValue, clsDataControl).strTag & mstrDELIMITER, mstrDELIMITER, 1, 1)
+    End Sub
+    '********************************************************************
     Friend ReadOnly Property blnKeyExists(ByVal vstrKey As String) As Boolean
         Get
             ' Searching for the tag with delimiters on both sides matches whole tags only, so "A"

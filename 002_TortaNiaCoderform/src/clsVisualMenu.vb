@@ -167,6 +167,7 @@ Class clsVisualMenu
 					imgDisabled = Me.icoIcon.ToBitmap
 					'paint the icon disabled in the background
 					ControlPaint.DrawImageDisabled(E.Graphics, imgDisabled, E.Bounds.Left + 4, E.Bounds.Top + 4, System.Drawing.SystemColors.InactiveCaptionText)
+					imgDisabled.Dispose()
 					'paint the icon normally in the foreground
 					E.Graphics.DrawIcon(Me.icoIcon, E.Bounds.Left + 2, E.Bounds.Top + 2)
 				End If
@@ -199,6 +200,7 @@ Class clsVisualMenu
 						'paint the icon disabled
 						imgDisabled = Me.icoIcon.ToBitmap
 						ControlPaint.DrawImageDisabled(E.Graphics, imgDisabled, E.Bounds.Left + 3, E.Bounds.Top + 3, System.Drawing.SystemColors.InactiveCaptionText)
+						imgDisabled.Dispose()
 					End If
 				End If
 			End If

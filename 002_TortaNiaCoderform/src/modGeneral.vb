@@ -18,11 +18,14 @@ Friend Module modGeneral
 	''' </summary>
 	Friend Function intStringWidth(ByVal vstrString As String, Optional ByVal vfntFont As Font = Nothing) As Integer
 		Dim dblWidth As Double
+		Dim blnOwnFont As Boolean
 		Try
 			If vfntFont Is Nothing Then
 				vfntFont = New Font(FontFamily.GenericSansSerif, 8.25F)
+				blnOwnFont = True
 			End If
 			dblWidth = modGlobalData.ggphGraphics.MeasureString(vstrString, vfntFont).Width
+			If blnOwnFont Then vfntFont.Dispose()
 			intStringWidth = CInt(dblWidth)
 		Catch ex As Exception
 			Throw

@@ -92,9 +92,9 @@ Friend Module modGlobalData
   ''' </summary>
   Friend Const gstrREGEX_POSTCODE_UK As String = "^(([A-Z]{1,2}\d{1,2})|([A-Z]{1,2}\d[A-Z]))\s?\d[ABDEFGHJLNPQRSTUWXYZ]{2}$"
   Friend Const gstrREGEX_ALPHA As String = "^[a-zA-Z ]*$"
-  Friend Const gstrREGEX_NUMERIC As String = "^([+-]{0,1}[\d].{0,1}[\d]+)*$"
+  Friend Const gstrREGEX_NUMERIC As String = "^([+-]{0,1}[\d]*\.{0,1}[\d]+)*$"
   Friend Const gstrREGEX_ALPHANUMERIC As String = "^\w+$"
-  Friend Const gstrREGEX_ZIPCODE As String = "^\d{5}-\d{4}|\d{5}$"
+  Friend Const gstrREGEX_ZIPCODE As String = "^(\d{5}-\d{4}|\d{5})$"
   ''' <summary>
   ''' 6 to 16 letters, with no digits.
   ''' </summary>
@@ -103,7 +103,7 @@ Friend Module modGlobalData
   ''' 6 to 16 characters of anything except whitespace.
   ''' </summary>
   Friend Const gstrREGEX_PASSWORD_WEAK As String = "^[^\s]{6,16}$"
-  Friend Const gstrREGEX_URL As String = "(http://)*([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?"
+  Friend Const gstrREGEX_URL As String = "^(https?://)*([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?$"
 
   ' Default data to assist in error handling etc.
 
