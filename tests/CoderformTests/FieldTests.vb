@@ -90,6 +90,8 @@ Public Class FieldTests
                       Assert.Equal({0, 2}, CType(objList.objValueUI, Integer()))
                       Assert.Equal({"Red", "Blue"}, objList.astrValue)
                   Next
+                  aobjLists(3).intSelection = -1
+                  Assert.Equal({-1}, CType(aobjLists(3).objValueUI, Integer()))
                   aobjLists(3).intSelection = 0
                   Assert.Equal("Red", aobjLists(3).ctlWindowsControl.Text)
                   CType(aobjLists(5).ctlWindowsControl.Controls(1), RadioButton).Checked = True
