@@ -3,7 +3,7 @@ Imports TortaNia.Coderform
 '<formitem type="form">
 Public Class clsCoreForm
     Inherits clsDataForm
-    Private Const mstrABOUT_TITLE As String = "Images"
+    Private Const mstrTITLE As String = "Images"
 
     '<method type="new start">
     Friend Sub New()
@@ -19,7 +19,7 @@ Public Class clsCoreForm
     ''' </summary>
     Friend Sub New(ByVal vblnTop As Boolean)
 
-        MyBase.New(mstrABOUT_TITLE, enmFormStyle.MDIParent, enmButtonTypes.Close _
+        MyBase.New(mstrTITLE, enmFormStyle.MDIParent, enmButtonTypes.Close _
             + enmButtonTypes.Minimize + enmButtonTypes.ExpandCollapse)
 
         '<block type="init">
@@ -75,7 +75,7 @@ Public Class clsCoreForm
                         ' The test ignores case, so undefined in any casing is left out of the
                         ' list.
                         If strName.ToLower <> "undefined" Then
-                            Dim objBMP As clsUDBitmap = .objAddBitmap(intVal, objFld.Name, objFld.Name)
+                            .objAddBitmap(intVal, objFld.Name, objFld.Name)
                         End If
                         ' The index counts every literal field, skipped ones included, so it
                         ' follows field position. With base 0 and fields undefined, A, B, A gets 1
@@ -108,7 +108,7 @@ Public Class clsCoreForm
                 .ctlVisualContainer.intGridWidth = 130
 
                 'Get a list of all the library images.
-                Dim objBMP As clsDataControl
+                Dim objBitmap As clsDataControl
 
                 For Each objFld As System.Reflection.FieldInfo In objType.GetFields()
                     If objFld.IsLiteral Then
@@ -117,8 +117,8 @@ Public Class clsCoreForm
                             ' The icon is looked up by the same position index, so the enmMenuIcon
                             ' fields must be in the order the pod numbers its icons.
                             Dim objIco As System.Drawing.Icon = vobjPod.icoIcon(intVal)
-                            objBMP = New clsUDBitmap(objIco.ToBitmap, objFld.Name, "<vstrCaption>", enmImage.Bitmap)
-                            .AddDataControl(objBMP, True)
+                            objBitmap = New clsUDBitmap(objIco.ToBitmap, objFld.Name, "<vstrCaption>", enmImage.Bitmap)
+                            .AddDataControl(objBitmap, True)
                         End If
                         ' The counter moves on even for skipped fields, so later icons stay
                         ' aligned.

@@ -21,15 +21,14 @@ Friend Class clsMainForm
             objAddMenu("&File", "E&xit")
 
             'The Core Pod set menu and caption.
-            Dim objCore As clsDataMenu = objAddMenu("&Core Pod", "&Core")
-            Dim strCaption As clsUDString = objAddString("")
-            Dim font As New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 24, System.Drawing.FontStyle.Bold)
-            strCaption.ctlWindowsControl.Font = font  '<property type="value" data="System.Drawing.Font" />
-            strCaption.ctlWindowsControl.ForeColor = System.Drawing.Color.Blue
-            strCaption.ctlVisual.intLeftPad = 0
-            strCaption.ctlVisual.intTopPad = 0
-            strCaption.ctlVisual.intRightPad = 250
-            strCaption.ctlVisual.intBottomPad = 50
+            objAddMenu("&Core Pod", "&Core")
+            Dim objCaption As clsUDString = objAddString("")
+            objCaption.ctlWindowsControl.Font = New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 24, System.Drawing.FontStyle.Bold)  '<property type="value" data="System.Drawing.Font" />
+            objCaption.ctlWindowsControl.ForeColor = System.Drawing.Color.Blue
+            objCaption.ctlVisual.intLeftPad = 0
+            objCaption.ctlVisual.intTopPad = 0
+            objCaption.ctlVisual.intRightPad = 250
+            objCaption.ctlVisual.intBottomPad = 50
 
             '<block type="init end">
         Catch exError As System.Exception

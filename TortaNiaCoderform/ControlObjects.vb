@@ -350,10 +350,10 @@ Friend Class clsPortedIntegerTextbox
         If vobjEventArgs.KeyChar = ControlChars.Back Then
             vobjEventArgs.Handled = False
 
-        ElseIf mblnAllowNegative And (mtxtStringControl.Text = "" And CStr(vobjEventArgs.KeyChar) = "-") Then
+        ElseIf mblnAllowNegative And (mtxtStringControl.Text = "" And vobjEventArgs.KeyChar = "-"c) Then
             vobjEventArgs.Handled = False
 
-        ElseIf (CStr(vobjEventArgs.KeyChar) < "0" Or CStr(vobjEventArgs.KeyChar) > "9") Then
+        ElseIf (vobjEventArgs.KeyChar < "0"c Or vobjEventArgs.KeyChar > "9"c) Then
             ' Test the key pressed against the range 0 to 9.
             ' Should the key be out of range, then mark the 
             ' text as handled.
@@ -382,13 +382,13 @@ Friend Class clsPortedFloatTextbox
         If vobjEventArgs.KeyChar = ControlChars.Back Then
             vobjEventArgs.Handled = False
 
-        ElseIf mblnAllowNegative And (mtxtStringControl.Text = "" And CStr(vobjEventArgs.KeyChar) = "-") Then
+        ElseIf mblnAllowNegative And (mtxtStringControl.Text = "" And vobjEventArgs.KeyChar = "-"c) Then
             vobjEventArgs.Handled = False
 
-        ElseIf (CStr(vobjEventArgs.KeyChar) = "." And mtxtStringControl.Text.IndexOf(".") = -1) Then
+        ElseIf (vobjEventArgs.KeyChar = "."c And mtxtStringControl.Text.IndexOf(".") = -1) Then
             vobjEventArgs.Handled = False
 
-        ElseIf (CStr(vobjEventArgs.KeyChar) < "0" Or CStr(vobjEventArgs.KeyChar) > "9") Then
+        ElseIf (vobjEventArgs.KeyChar < "0"c Or vobjEventArgs.KeyChar > "9"c) Then
             ' Test the key pressed against the range 0 to 9.
             ' Should the key be out of range, then mark the 
             ' text as handled.

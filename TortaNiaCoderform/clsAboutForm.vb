@@ -100,7 +100,6 @@ Partial Public Class clsAboutForm
             End If
 
             Dim objDBLText As clsDataBlockList
-            Dim objDBLDescription As clsDataBlockList
 
             ' The icon area holds the image, the main text, the description block and the assembly
             ' name, in the order they are added.

@@ -140,7 +140,6 @@ Friend Class clsBound
 
 		Dim dblVertical As Double
 		Dim dblHorizontal As Double
-		Dim dblAspect As Double
 		Dim intVerticalHeight As Integer
 		Dim intVerticalWidth As Integer
 		Dim intHorizontalHeight As Integer
@@ -148,18 +147,17 @@ Friend Class clsBound
 		Dim objNewBox As clsBound
 
 		Try
-			dblAspect = dblIDEAL_ASPECT_RATIO
 			'Vertical
 			intVerticalWidth = intWidth
 			intVerticalHeight = intHeight + vobjBox.intHeight
 			' A zero width gives Infinity or NaN rather than an error. Any comparison with NaN is
 			' False, which selects the horizontal branch.
-			dblVertical = CDbl(intVerticalHeight) / CDbl(intVerticalWidth)
+			dblVertical = intVerticalHeight / intVerticalWidth
 			'Horizontal
 			intHorizontalWidth = intWidth + vobjBox.intWidth
 			intHorizontalHeight = intHeight
-			dblHorizontal = CDbl(intHorizontalHeight) / CDbl(intHorizontalWidth)
-			If (Math.Abs(dblVertical - dblAspect) < Math.Abs(dblHorizontal - dblAspect)) Then
+			dblHorizontal = intHorizontalHeight / intHorizontalWidth
+			If (Math.Abs(dblVertical - dblIDEAL_ASPECT_RATIO) < Math.Abs(dblHorizontal - dblIDEAL_ASPECT_RATIO)) Then
 				' The new box reads this box's corner and size before the next lines enlarge it.
 				objNewBox = New clsBound(intX, intY + intHeight, intWidth, vobjBox.intHeight)
 				intHeight = intVerticalHeight

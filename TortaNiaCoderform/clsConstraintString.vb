@@ -164,7 +164,7 @@ Public Class clsConstraintString
 
     Private Function blnValidatePattern(ByVal vstrValue As String) As Boolean
         Try
-            If CBool(Regex.Match(vstrValue, mstrPattern).Success) Then
+            If Regex.Match(vstrValue, mstrPattern).Success Then
                 Return Not mblnInvert
             Else
                 Return mblnInvert

@@ -52,7 +52,6 @@ Public Class clsCoreStringBlock
     ByVal venmBorder As enmBorderStyle, _
     ByVal vstrDelimiter As String)
 
-        Dim objUDType As clsUDType
         Dim strField As String
 
         Try
@@ -76,7 +75,7 @@ Public Class clsCoreStringBlock
 
                 ' NOTE: This assumes String (so far) [because you cannot reasonably query x fields for 'an object'.]
 
-                objUDType = Me.objAddString(strField.Trim, _
+                Me.objAddString(strField.Trim, _
                                             "", _
                                             strField.Trim, _
                                             vintWidth, vintWidth, _

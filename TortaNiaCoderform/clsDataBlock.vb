@@ -46,7 +46,6 @@ Public Class clsDataBlock
         Me.New(vstrCaption, venmBorder, vstrCaption)
     End Sub
     Public Sub New(ByVal vstrCaption As String, ByVal venmBorder As enmBorderStyle, ByVal vstrTag As String)
-        Const ksubNAME As String = "Sub New"
         Try
             Me.strCaption = vstrCaption
             Me.menmBorder = venmBorder

@@ -31,7 +31,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
                    Optional ByVal venmLabelPosition As enmPositionSet = enmPositionSet.LeftUpper, _
                    Optional ByVal vstrTag As String = "<vstrCaption>")
         MyBase.New(vstrCaption, venmBorder, venmCompaction, vstrTag)
-        Const ksubNAME As String = "Sub New"
         Try
             'set defaults
             If venmLabelPosition = enmPositionSet.DefaultPosition Then venmLabelPosition = enmPositionSet.LeftUpper
@@ -45,7 +44,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
     '                        default position
     '           vblnAddCaption: add a label with the control's caption
     Overloads Sub AddDataControl(ByVal vobjControl As clsDataControl, ByVal vblnAddCaption As Boolean)
-        Const ksubNAME As String = "AddDataControl"
         ' The control is added before its label, because AddLabel locates the label against the
         ' control.
         AddDataControl(vobjControl, enmPositionSet.DefaultPosition, enmCompactionSet.DefaultCompaction)
@@ -58,7 +56,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddBoolean(vstrCaption, False, vstrCaption)
     End Function
     Public Function objAddBoolean(ByVal vstrCaption As String, ByVal vblnInitialData As Boolean, ByVal vstrTag As String) As clsUDBoolean
-        Const ksubNAME As String = "objAddBoolean"
         Try
             objAddBoolean = New clsUDBoolean(vstrCaption, vblnInitialData, vstrTag, enmBoolean.CheckBox)
             ' No label is added for booleans, while the integer, float, bitmap and date adders,
@@ -75,7 +72,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddInteger(vstrCaption, 0, vstrCaption)
     End Function
     Public Function objAddInteger(ByVal vstrCaption As String, ByVal vintInitialData As Integer, ByVal vstrTag As String) As clsUDInteger
-        Const ksubNAME As String = "objAddInteger"
         Try
             objAddInteger = New clsUDInteger(vstrCaption, vintInitialData, vstrTag, enmInteger.IntegerTextbox)
             MyBase.AddDataControl(objAddInteger)
@@ -91,7 +87,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddFloat(vstrCaption, 0.0#, vstrCaption)
     End Function
     Public Function objAddFloat(ByVal vstrCaption As String, ByVal vdblInitialData As Double, ByVal vstrTag As String) As clsUDFloat
-        Const ksubNAME As String = "objAddFloat"
         Try
             objAddFloat = New clsUDFloat(vstrCaption, vdblInitialData, vstrTag, enmFloat.FloatTextbox)
             MyBase.AddDataControl(objAddFloat)
@@ -106,7 +101,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddBitmap(venmIcon, "", "")
     End Function
     Public Function objAddBitmap(ByVal venmIcon As enmLib, ByVal vstrCaption As String, ByVal vstrTag As String) As clsUDBitmap
-        Const ksubNAME As String = "objAddBitmap"
         Try
             objAddBitmap = New clsUDBitmap(venmIcon, vstrCaption, vstrTag, enmImage.Bitmap)
             MyBase.AddDataControl(objAddBitmap)
@@ -116,7 +110,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         End Try
     End Function
     Public Function objAddBitmap(ByVal vintIcon As Integer, ByVal vstrCaption As String, ByVal vstrTag As String) As clsUDBitmap
-        Const ksubNAME As String = "objAddBitmap"
         Try
             objAddBitmap = New clsUDBitmap(vintIcon, mobjUserPod, vstrCaption, vstrTag, enmImage.Bitmap)
             MyBase.AddDataControl(objAddBitmap)
@@ -137,18 +130,15 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddString(vstrCaption, vstrCaption, enmString.Label)
     End Function
     Public Function objAddString(ByVal vstrCaption As String, ByVal venmVisualType As enmString) As clsUDString
-        Const ksubNAME As String = "objAddstring"
         Return objAddString(vstrCaption, "", vstrCaption, -1, -1, venmVisualType)
     End Function
     Public Function objAddString(ByVal vstrCaption As String, ByVal vstrInitialData As String, ByVal venmVisualType As enmString) As clsUDString
-        Const ksubNAME As String = "objAddstring"
         Return objAddString(vstrCaption, vstrInitialData, vstrCaption, -1, -1, venmVisualType)
     End Function
     Public Function objAddString(ByVal vstrCaption As String, ByVal vstrInitialData As String, _
                 Optional ByVal vstrTag As String = "<vstrCaption>", _
                 Optional ByVal vintLength As Integer = -1, Optional ByVal vintMaxWidth As Integer = -1, _
                 Optional ByVal venmVisualType As enmString = enmString.Textbox) As clsUDString
-        Const ksubNAME As String = "objAddstring"
         Try
             ' For visual types other than Label and Textbox, the caption replaces the initial
             ' data, and no width defaults or label are applied.
@@ -171,7 +161,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddDate(vstrCaption, #1/1/1900#, vstrCaption)
     End Function
     Public Function objAddDate(ByVal vstrCaption As String, ByVal vdatInitialData As Date, ByVal vstrTag As String) As clsUDDate
-        Const ksubNAME As String = "objAddDate"
         Try
             objAddDate = New clsUDDate(vstrCaption, vdatInitialData, vstrTag, enmDate.DateTimePickerLongDate)
             MyBase.AddDataControl(objAddDate)
@@ -182,7 +171,6 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
     End Function
     Private Sub AddLabel(ByVal vobjLabelledControl As clsDataControl)
         'create and add a String widget positioned at the specified control
-        Const ksubNAME As String = "AddLabel"
         Dim strCaption As String
         Dim objLabel As clsUDString
         Try

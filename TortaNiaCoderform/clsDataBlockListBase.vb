@@ -28,7 +28,6 @@ Public MustInherit Class clsDataBlockListBase
     '       vstrTag: vstrCaption: same as caption (not null version)
     Public Sub New(ByVal vstrCaption As String, ByVal venmBorder As enmBorderStyle, ByVal venmCompaction As enmCompactionSet, ByVal vstrTag As String)
         MyBase.New(vstrCaption, venmBorder, vstrTag)
-        Const ksubNAME As String = "Sub New"
         Try
             ' DefaultCompaction becomes Regular here, so the stored compaction, which
             ' AddDataControl falls back to, starts as a concrete level.
@@ -55,7 +54,6 @@ Public MustInherit Class clsDataBlockListBase
     'Throws if vobjControl is Nothing.
     Public Overloads Sub AddDataControl(ByVal vobjControl As clsDataControl, ByVal venmPosition As enmPositionSet, _
             ByVal venmCompaction As enmCompactionSet)
-        Const ksubNAME As String = "AddDataControl"
         Dim objLastControl As clsDataControl
         Dim pntLastPads As Point
         Try
@@ -91,7 +89,6 @@ Public MustInherit Class clsDataBlockListBase
         'sets width of margin space between control boundary and visual representation
         'Input: venmCompaction: enmCompactionSet value, the resulting fill character data width
         '                       between the data block rectangle and the textbox
-        Const ksubNAME As String = "SetMargins"
         Dim intWidthMargin As Integer
         Dim intHeightMargin As Integer
         Try
@@ -122,7 +119,6 @@ Public MustInherit Class clsDataBlockListBase
         '       vctlControl: visual of the control to pad
         '       vpntLastPads: left and top pads of the last control
         '       venmCompaction: one of enmCompactionSet's members
-        Const ksubNAME As String = "AddPad"
         Dim intHorizontalPad As Integer
         Dim intVerticalPad As Integer
         Try

@@ -28,7 +28,6 @@ Public Class clsDataBlockListIcon : Inherits clsDataBlockList
         '       vstrCaption: data caption
         '       venmBorder: Enum of whether or not a border is drawn around the block
         '       vstrTag: vstrCaption: same as caption (not null version)
-        Const ksubNAME As String = "CommonNew"
         Dim objUDBitmap As clsUDBitmap
         Try
             If venmIcon <> enmLib.Undefined Then
@@ -53,20 +52,16 @@ Public Class clsDataBlockListIcon : Inherits clsDataBlockList
     'INPUT: vobjControl: a data control
     'Convenience method, just adds control at defaults
     Overloads Sub AddDataControl(ByVal vobjControl As clsDataControl)
-        Const ksubNAME As String = "AddDataControl"
         ' mobjMainScreen is typed clsDataBlockList and these overloads are not overridable, so
         ' calls on it bind to the base methods. They therefore do not loop back here, even when it
         ' is Me.
         mobjMainScreen.AddDataControl(vobjControl, enmPositionSet.DefaultPosition, enmCompactionSet.DefaultCompaction)
     End Sub
     Overloads Sub AddDataControl(ByVal vobjControl As clsDataControl, ByVal vblnAddLabel As Boolean)
-        Const ksubNAME As String = "AddDataControl"
         mobjMainScreen.AddDataControl(vobjControl, vblnAddLabel)
     End Sub
     Overloads Sub AddDataControl(ByVal vobjControl As clsDataControl, ByVal venmPosition As enmPositionSet, _
                             Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.DefaultCompaction)
-        Const ksubNAME As String = "AddDataControl"
-        If venmCompaction = enmCompactionSet.DefaultCompaction Then venmCompaction = enmCompactionSet.DefaultCompaction
         mobjMainScreen.AddDataControl(vobjControl, venmPosition, venmCompaction)
     End Sub
 End Class

@@ -81,8 +81,8 @@ Public Class clsDataButton
             ' capped at 200 by 20.
             If venmVisualType <> enmButton.Custom Then
                 objValue = strCaption
-                sglDataWidth = CSng(vsglDataWidth)
-                sglDataHeight = CSng(vsglDataHeight)
+                sglDataWidth = vsglDataWidth
+                sglDataHeight = vsglDataHeight
                 sglDataWidthMax = 200
                 sglDataHeightMax = 20
             End If

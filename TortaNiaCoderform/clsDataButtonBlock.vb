@@ -27,7 +27,7 @@ Public Class clsDataButtonBlock
             Try
                 objDataButton = CType(objDataControlCollection(vintIndex), clsDataButton)
             Catch ex As InvalidCastException
-                Throw New ArgumentException(modResources.strErr(enmErrSet.ERR_DATA_CONTROL_NOT_BUTTON, CType(vintIndex, Integer).ToString, ""))
+                Throw New ArgumentException(modResources.strErr(enmErrSet.ERR_DATA_CONTROL_NOT_BUTTON, vintIndex.ToString, ""))
             End Try
 
         End Get
@@ -112,7 +112,7 @@ Public Class clsDataButtonBlock
 	Private Sub CommonCSVNew(ByVal vstrButtons As String, ByVal venmDirection As enmDirectionSet, ByVal venmCompaction As enmCompactionSet, ByVal vstrCaption As String, ByVal vstrTag As String, ByVal venmBorder As enmBorderStyle, ByVal vstrDelimiter As String)
 		Try
 			Dim objButton As clsDataButton
-			Dim lngButtonIndex As Integer = 0
+			Dim intButtonIndex As Integer = 0
 			Dim strButtonTag As String
 
 			' Caption-list blocks default to TopDown.
@@ -131,10 +131,10 @@ Public Class clsDataButtonBlock
 
 				' Tags are the block's tag plus the zero-based position. For example, tag "Nav"
 				' with "Prev,Next" gives "Nav0" and "Nav1".
-				strButtonTag = Me.strTag & CType(lngButtonIndex, Integer).ToString
+				strButtonTag = Me.strTag & intButtonIndex.ToString
 				objButton = New clsDataButton(strButtonCaption, False, strButtonTag, 8, 1, Nothing, enmButton.WindowsButton)
 				MyBase.AddDataControl(objButton)
-				lngButtonIndex = lngButtonIndex + 1
+				intButtonIndex = intButtonIndex + 1
 			Next
 		Catch ex As Exception
 			Throw

@@ -739,10 +739,9 @@ Public MustInherit Class clsDataControl
                     ' it is critical that this is called after the control is visible.
 
                 Case enmControlState.Focused
-                    Dim blnFocused As Boolean
                     ' The result of Focus is not used. A control that cannot take focus is left as
                     ' it is.
-                    blnFocused = ctlWindowsControl.Focus()
+                    ctlWindowsControl.Focus()
 
                 Case enmControlState.Locked, enmControlState.NotLocked
                     ' Only a TextBox can be locked. For any other control, Locked and NotLocked do

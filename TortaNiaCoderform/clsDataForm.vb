@@ -36,7 +36,7 @@ Public Class clsDataForm
 	''' </summary>
 	Public WriteOnly Property AcceptButton() As clsDataButton
 		Set(ByVal Value As clsDataButton)
-			mfrmVisualForm.AcceptButton = CType(Value.objPortedButtonControl.btnButton, IButtonControl)
+			mfrmVisualForm.AcceptButton = Value.objPortedButtonControl.btnButton
 		End Set
 	End Property
 
@@ -46,7 +46,7 @@ Public Class clsDataForm
 	''' </summary>
 	Public WriteOnly Property CancelButton() As clsDataButton
 		Set(ByVal Value As clsDataButton)
-			mfrmVisualForm.CancelButton = CType(Value.objPortedButtonControl.btnButton, IButtonControl)
+			mfrmVisualForm.CancelButton = Value.objPortedButtonControl.btnButton
 		End Set
 	End Property
 
@@ -102,12 +102,12 @@ Public Class clsDataForm
 				If venmButtonBlock = enmButtonTypes.OKReturn Or _
 					venmButtonBlock = enmButtonTypes.OKReturnCancel Or _
 					venmButtonBlock = enmButtonTypes.OKReturnCancelEscape Then
-					mfrmVisualForm.AcceptButton = CType(mobjButtonBlock.objButtonOK.objPortedButtonControl.btnButton, IButtonControl)
+					mfrmVisualForm.AcceptButton = mobjButtonBlock.objButtonOK.objPortedButtonControl.btnButton
 				End If
 				If venmButtonBlock = enmButtonTypes.OKCancelEscape Or _
 					venmButtonBlock = enmButtonTypes.CancelEscape Or _
 					venmButtonBlock = enmButtonTypes.OKReturnCancelEscape Then
-					mfrmVisualForm.CancelButton = CType(mobjButtonBlock.objButtonCancel.objPortedButtonControl.btnButton, IButtonControl)
+					mfrmVisualForm.CancelButton = mobjButtonBlock.objButtonCancel.objPortedButtonControl.btnButton
 				End If
 				' Only types that carry an OK button. The Cancel-only types have no objButtonOK to
 				' attach the form to.
@@ -154,14 +154,12 @@ Public Class clsDataForm
 			If Not objDataMenuCollection Is Nothing Then
 				mmenMainMenu = New MainMenu
 				mfrmVisualForm.Menu = mmenMainMenu
-				Dim objMainMenu As MainMenu
 				Dim objTopLevelMenu As MenuItem
 				Dim objDataMenu As clsDataMenu
 				For Each objDataMenu In objDataMenuCollection
 					If objDataMenu.enmMenuSiting <> enmMenuSitingSet.enmMenuContext Then
 						objTopLevelMenu = objDataMenu.mnuGenerateMenu(enmMenuSitingSet.enmMenuContext, True)
-						objMainMenu = mmenMainMenu
-						objMainMenu.MenuItems.Add(objTopLevelMenu)
+						mmenMainMenu.MenuItems.Add(objTopLevelMenu)
 					End If
 				Next
 			End If

@@ -71,7 +71,7 @@ Public Class clsDuty : Implements IDisposable
 		Dim objAction As clsDutyAction
 
 		' An empty or Nothing message falls back to the constraint's, which must then be set.
-		If CStr(vstrMessage) = "" Then vstrMessage = mobjConstraint.strMessage
+		If vstrMessage = "" Then vstrMessage = mobjConstraint.strMessage
 		objAction = New clsDutyAction(vobjDataControl, venmActionType, vstrMessage, venmActOn)
 		mobjActionList.Add(objAction)
 	End Sub

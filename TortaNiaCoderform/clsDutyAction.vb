@@ -70,14 +70,14 @@ Public Class clsDutyAction
 
 	Friend Sub Perform(ByVal vblnState As Boolean, ByRef rblnMessageShown As Boolean, Optional ByRef rblnValid As Boolean = True)
 		Try
-			Dim vblnDoIt As Boolean
+			Dim blnDoIt As Boolean
 			' Compared by truth value, so any nonzero enmActOn member counts as True.
-			vblnDoIt = (CBool(vblnState) = CBool(enmActOnState))
+			blnDoIt = (vblnState = CBool(enmActOnState))
 			'Do nothing for Status change actions
 			Select Case enmAction
 				Case enmControlState.Undefined
 				Case enmControlState.DoValidation
-					If vblnDoIt Then
+					If blnDoIt Then
 						' Runs the target's own validation, whose result replaces rblnValid. An
 						' untriggered check reports valid. No other action changes rblnValid.
 						rblnValid = objTarget.blnDoDuty(enmDutyBinding.Validation, rblnMessageShown, "")
@@ -85,7 +85,7 @@ Public Class clsDutyAction
 						rblnValid = True
 					End If
 				Case enmControlState.MessageAlert
-					If vblnDoIt Then
+					If blnDoIt Then
 						' The flag is shared across a pass, so only the first failing alert shows
 						' a message, and then focuses and selects its control.
 						If Not rblnMessageShown Then
@@ -99,31 +99,31 @@ Public Class clsDutyAction
 					' Paired states apply the named state when triggered and the opposite state
 					' otherwise, so the other outcome undoes it. Example: NotEnabled disables on a
 					' match and enables otherwise.
-					If vblnDoIt = (enmAction = enmControlState.MarkAlert) Then
+					If blnDoIt = (enmAction = enmControlState.MarkAlert) Then
 						objTarget.SetState(enmControlState.MarkAlert, strMessage)
 					Else
 						objTarget.SetState(enmControlState.NotMarkAlert, strMessage)
 					End If
 				Case enmControlState.Enabled, enmControlState.NotEnabled
-					If vblnDoIt = (enmAction = enmControlState.Enabled) Then
+					If blnDoIt = (enmAction = enmControlState.Enabled) Then
 						objTarget.SetState(enmControlState.Enabled)
 					Else
 						objTarget.SetState(enmControlState.NotEnabled)
 					End If
 				Case enmControlState.Visible, enmControlState.NotVisible
-					If vblnDoIt = (enmAction = enmControlState.Visible) Then
+					If blnDoIt = (enmAction = enmControlState.Visible) Then
 						objTarget.SetState(enmControlState.Visible)
 					Else
 						objTarget.SetState(enmControlState.NotVisible)
 					End If
 				Case enmControlState.Focused, enmControlState.NotFocused
-					If vblnDoIt = (enmAction = enmControlState.Focused) Then
+					If blnDoIt = (enmAction = enmControlState.Focused) Then
 						objTarget.SetState(enmControlState.Focused)
 					Else
 						objTarget.SetState(enmControlState.NotFocused)
 					End If
 				Case enmControlState.Selected, enmControlState.NotSelected
-					If vblnDoIt = (enmAction = enmControlState.Selected) Then
+					If blnDoIt = (enmAction = enmControlState.Selected) Then
 						objTarget.SetState(enmControlState.Selected)
 					Else
 						objTarget.SetState(enmControlState.NotSelected)

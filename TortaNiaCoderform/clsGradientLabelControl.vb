@@ -124,7 +124,7 @@ Public Class clsGradientLabelControl
         End Set
     End Property
     Public Function ctlGenerateControl() As Control Implements IPortedControl.ctlGenerateControl
-        Return CType(Me, System.Windows.Forms.Control)
+        Return Me
     End Function
     '- Subroutine
     '- . control

@@ -274,7 +274,6 @@ Public Class clsDataMenu
 	Private Sub MenuItem_Click(ByVal vobjSender As Object, _
 									ByVal vevtEventArgs As EventArgs)
 		Dim blnEnter As Boolean
-		Dim objThisMenu As MenuItem
 		Dim objMenuEventArgs As clsMenuClickedEventArgs
         Dim strCoreName As String
         Try
@@ -287,8 +286,6 @@ Public Class clsDataMenu
             End If
 
             If blnEnter = True Then
-                objThisMenu = CType(vobjSender, MenuItem)
-
                 'Find the Coderform name of the menu item clicked,
                 'ie remove the & char if it is present
                 strCoreName = Replace(Me.strTag, "&", "")

@@ -159,7 +159,6 @@ Friend Class clsPortedCheckChoice
            ' Calls the parent's function to signal that the data has changed.
 
            Try
-               Dim vobjCheckbox As CheckBox = DirectCast(vobjSender, CheckBox)
                MyBase.OnDataChanged(vobjSender, vobjEventArgs)
            Catch e As Exception
                Throw

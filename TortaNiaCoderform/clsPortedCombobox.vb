@@ -104,7 +104,7 @@ Friend Class clsPortedCombobox
         ' SetDataBounds fixes the height at one row, so a 13-pixel font gives 13 + 10 = 23
         ' pixels.
         cboCombobox.Height = CInt(cboCombobox.Font.Height * sglDataHeight) + 10
-        cboCombobox.Width = CInt(intStringWidth(vstrWidest, cboCombobox.Font) + 20)
+        cboCombobox.Width = intStringWidth(vstrWidest, cboCombobox.Font) + 20
 
     End Sub
 

@@ -121,7 +121,7 @@ Friend MustInherit Class clsPortedControl
                 Case enmControlState.Focused
                     ' Focus returns False when the control cannot take focus, for example while it
                     ' is hidden or disabled, and that result is ignored.
-                    Dim blnTemp As Boolean = ctlWindowsControl.Focus()
+                    ctlWindowsControl.Focus()
 
                 Case enmControlState.NotFocused
                     ' Ignore

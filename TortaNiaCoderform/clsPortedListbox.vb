@@ -91,7 +91,7 @@ Friend Class clsPortedListbox
         ' Rows times item height plus 5. For example, 4 rows at 13 pixels give 57 pixels. The
         ' item height is the font height on Windows, and a pixel more under Mono.
         lstListbox.Height = CInt(lstListbox.ItemHeight * sglDataHeight) + 5
-        lstListbox.Width = CInt(intStringWidth(vstrWidest, lstListbox.Font) + 20)
+        lstListbox.Width = intStringWidth(vstrWidest, lstListbox.Font) + 20
 
     End Sub
 

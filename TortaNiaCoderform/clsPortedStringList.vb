@@ -106,7 +106,7 @@ Friend MustInherit Class clsPortedStringList
 
             ' mintMaxX is the widest a control has gotten yet. (Height not recorded
             '  because the cursor will always be below the lowest control.)
-            mintMaxX = CInt(Math.Max(mintMaxX, vctlControl.Size.Width + mintHorizontalSeparation))
+            mintMaxX = Math.Max(mintMaxX, vctlControl.Size.Width + mintHorizontalSeparation)
 
             mctlCanvas.Controls.Add(vctlControl)
 

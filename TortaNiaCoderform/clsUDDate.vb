@@ -50,7 +50,7 @@ Public Class clsUDDate
         Try
             'if default set to today.
             If vdtmInitialValue = #1/1/1900# Then
-                vdtmInitialValue = CDate(Today)
+                vdtmInitialValue = Today
             End If
             Select Case venmVisualType
                 Case enmDate.DateTimePickerLongDate

@@ -12,7 +12,7 @@ Public Class clsUDFloat
         Get
             ' CInt rounds half to even before Int runs. For example, 2.5 gives 2, 3.5 gives 4 and
             ' -2.5 gives -2.
-            intValue = CType(Int(CInt(Me.objValue)), Integer)
+            intValue = Int(CInt(Me.objValue))
         End Get
         Set(ByVal Value As Integer)
             Me.objValue = Value

@@ -64,7 +64,7 @@ Partial Public Class clsUDString
         Try
             ' The initial data is untagged before any control sees it. Separator and gradient
             ' labels show the caption, not this data.
-            vstrInitialData = CStr(strUntag(vstrInitialData))
+            vstrInitialData = strUntag(vstrInitialData)
             Select Case venmVisualType
                 Case enmString.Label
                     objPortedStringControl = New clsPortedLabel(vstrInitialData)

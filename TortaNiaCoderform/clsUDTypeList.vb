@@ -47,7 +47,6 @@ Public MustInherit Class clsUDTypeList
 			' event handlers and value access act on this list control.
 			mobjPortedListControl = Value
 			MyBase.objPortedControl = Value
-			MyBase.mobjPortedControl = mobjPortedListControl
 		End Set
 	End Property
 

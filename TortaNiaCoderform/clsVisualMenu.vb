@@ -148,11 +148,11 @@ Class clsVisualMenu
 			End If
 
 			' Text starts 30 pixels in, clearing the 22-pixel bevel and the icon.
-			flt_text = New System.Drawing.RectangleF(CSng(E.Bounds.Left + 30), CSng(E.Bounds.Top), CSng(E.Bounds.Width - 30), E.Bounds.Height)
+			flt_text = New System.Drawing.RectangleF(E.Bounds.Left + 30, E.Bounds.Top, E.Bounds.Width - 30, E.Bounds.Height)
 
 			' Highlight only when selected and enabled. A disabled item draws the same whether
 			' selected or not.
-			If (CInt(E.State) And DrawItemState.Selected) = DrawItemState.Selected And (CInt(E.State) And DrawItemState.Disabled) <> DrawItemState.Disabled Then
+			If (E.State And DrawItemState.Selected) = DrawItemState.Selected And (E.State And DrawItemState.Disabled) <> DrawItemState.Disabled Then
 				'the menu item is selected and not disabled then paint the highlight box
 				bshBackground = New SolidBrush(Me.colSelectedColour)
 				E.Graphics.FillRectangle(bshBackground, E.Bounds)
@@ -193,7 +193,7 @@ Class clsVisualMenu
 				End If
 
 				If Not Me.icoIcon Is Nothing Then
-					If (CInt(E.State) And DrawItemState.Disabled) <> DrawItemState.Disabled Then
+					If (E.State And DrawItemState.Disabled) <> DrawItemState.Disabled Then
 						'the icon is not disabled, just paint it normally
 						E.Graphics.DrawIcon(Me.icoIcon, E.Bounds.Left + 3, E.Bounds.Top + 3)
 					Else
@@ -208,7 +208,7 @@ Class clsVisualMenu
 			'set the actual text position of this item
 			sngTextTop = flt_text.Y + (flt_text.Height - Me.mszeText.Height) / 2
 
-			If (CInt(E.State) And DrawItemState.Disabled) = DrawItemState.Disabled Then
+			If (E.State And DrawItemState.Disabled) = DrawItemState.Disabled Then
 				'paint the text in disabled state
 				bshText = New SolidBrush(SystemColors.GrayText)
 				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, bshText, flt_text.X, sngTextTop, Me.msftMenuItem)
@@ -233,9 +233,9 @@ Class clsVisualMenu
 		Dim sngTextTop As Single
 
 		Try
-			flt_text = New System.Drawing.RectangleF(CSng(E.Bounds.Left + 5), CSng(E.Bounds.Top), CSng(E.Bounds.Width), E.Bounds.Height)
+			flt_text = New System.Drawing.RectangleF(E.Bounds.Left + 5, E.Bounds.Top, E.Bounds.Width, E.Bounds.Height)
 
-			If (CInt(E.State) And DrawItemState.Selected) = DrawItemState.Selected And (CInt(E.State) And DrawItemState.Disabled) <> DrawItemState.Disabled Then
+			If (E.State And DrawItemState.Selected) = DrawItemState.Selected And (E.State And DrawItemState.Disabled) <> DrawItemState.Disabled Then
 				bshBackground = New SolidBrush(Me.colSelectedColour)
 				E.Graphics.FillRectangle(bshBackground, E.Bounds)
 				bshBackground.Dispose()
@@ -247,7 +247,7 @@ Class clsVisualMenu
 			'set the actual text position this item
 			sngTextTop = flt_text.Y + (flt_text.Height - Me.mszeText.Height) / 2
 
-			If (CInt(E.State) And DrawItemState.Disabled) = DrawItemState.Disabled Then
+			If (E.State And DrawItemState.Disabled) = DrawItemState.Disabled Then
 				'paint the text disabled
 				bshBackground = New SolidBrush(SystemColors.GrayText)
 				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, bshBackground, flt_text.X, sngTextTop, Me.msftMenuItem)
