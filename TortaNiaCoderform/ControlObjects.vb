@@ -13,7 +13,7 @@ Friend Class clsPortedRadioChoice
     Protected Friend Overrides Property objValue() As Object
         Get
             Dim iteRadioButton As RadioButton
-            Dim lngCounter As Integer
+            Dim intCounter As Integer
             Dim aintReturn(50) As Integer
             Try
                 ' Loop through the radio buttons
@@ -22,14 +22,14 @@ Friend Class clsPortedRadioChoice
                         If iteRadioButton.Checked Then
                             ' CInt on Name works because MakeControl names every button with its
                             ' zero-based index in astrGamut.
-                            aintReturn(lngCounter) = CInt(iteRadioButton.Name)
-                            lngCounter += 1
+                            aintReturn(intCounter) = CInt(iteRadioButton.Name)
+                            intCounter += 1
                         End If
                     End If
                 Next
                 ' Redim the return array just to the number of selected elements,
                 ' otherwise the list counself will show up as 50 entries
-                ReDim Preserve aintReturn(lngCounter - 1)
+                ReDim Preserve aintReturn(intCounter - 1)
                 ' Return the selected elements as an array of integers
                 Return aintReturn
             Catch ex As Exception
@@ -99,14 +99,14 @@ Friend Class clsPortedRadioChoice
 
         Dim iteRadioButton As RadioButton
         Dim strItemText As String
-        Dim lngCounter As Integer
+        Dim intCounter As Integer
 
         Try
             ' Add each of the elements as a separate radio button.
             For Each strItemText In mstrGamut
                 iteRadioButton = New RadioButton
                 iteRadioButton.SuspendLayout()
-                iteRadioButton.Name = CStr(lngCounter)
+                iteRadioButton.Name = CStr(intCounter)
 
                 iteRadioButton.Text = strItemText
                 ' The extra 30 leaves room beside the measured text for the button's circle.
@@ -116,7 +116,7 @@ Friend Class clsPortedRadioChoice
                 AddHandler iteRadioButton.CheckedChanged, AddressOf Me.onSelectedIndexChanged
                 Me.AddSingleControl(iteRadioButton)
                 iteRadioButton.ResumeLayout(False)
-                lngCounter += 1
+                intCounter += 1
             Next
 
             Me.SetSize()
@@ -175,27 +175,27 @@ Friend Class clsPortedLabel
     End Sub
 
     Protected Friend Overrides Function ctlGenerateControl() As Control
-        Dim lngWidth As Integer
-        Dim lngDummy As Integer
+        Dim intWidth As Integer
+        Dim intLineCount As Integer
         Dim strWideString As String
         Try
-            ' lngDummy receives the line count and becomes the height in lines when none was set.
-            strWideString = strWidestString(lblLabel.Text, ControlChars.Cr, lngDummy)
+            ' intLineCount receives the line count and becomes the height in lines when none was set.
+            strWideString = strWidestString(lblLabel.Text, ControlChars.Cr, intLineCount)
             ' -1 means "size from content", as set in the base constructor.
             If CInt(Me.sglDataHeight) = -1 Then
-                sglDataHeight = lngDummy
+                sglDataHeight = intLineCount
             End If
             If CInt(Me.sglDataWidth) = -1 Then
                 sglDataWidth = strWideString.Length
-                lngWidth = intStringWidth(strWideString, lblLabel.Font) + 5
+                intWidth = intStringWidth(strWideString, lblLabel.Font) + 5
             Else
                 ' An explicit width counts characters at 0.7 of the point size plus 10. For
                 ' example, 8.25 pt and 20 characters give 8.25*0.7*20+10 = 125.5, which CInt
                 ' rounds to 126.
-                lngWidth = CInt(lblLabel.Font.SizeInPoints * 0.7 * sglDataWidth) + 10
+                intWidth = CInt(lblLabel.Font.SizeInPoints * 0.7 * sglDataWidth) + 10
             End If
 
-            lblLabel.Width = lngWidth
+            lblLabel.Width = intWidth
             ' The height is the font height plus 3, times the number of lines: Mono's Label draws
             ' no line that does not fit whole. For example, a 13-pixel font and 3 lines give 48.
             lblLabel.Height = CInt((lblLabel.Font.Height + 3) * Me.sglDataHeight)
@@ -283,12 +283,12 @@ Friend Class clsPortedTextbox
     End Sub
 
     Protected Friend Overrides Function ctlGenerateControl() As Control
-        Dim lngLineCount As Integer
+        Dim intLineCount As Integer
         Dim strWideString As String
         Try
-            strWideString = strWidestString(mtxtStringControl.Text, ControlChars.Cr, lngLineCount)
+            strWideString = strWidestString(mtxtStringControl.Text, ControlChars.Cr, intLineCount)
             If CInt(Me.sglDataHeight) = -1 Then
-                sglDataHeight = lngLineCount
+                sglDataHeight = intLineCount
             End If
             If CInt(Me.sglDataHeightMax) = -1 Then
                 sglDataHeightMax = 1

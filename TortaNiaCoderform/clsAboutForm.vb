@@ -103,15 +103,15 @@ Partial Public Class clsAboutForm
 
             ' The icon area holds the image, the main text, the description block and the assembly
             ' name, in the order they are added.
-            Dim objDBLighArea As New clsDataBlockListIcon("", enmBorderStyle.None, enmCompactionSet.VeryCompact)
-            objDBLighArea.ctlVisual.intBottomPad = 0
+            Dim objDBLIconArea As New clsDataBlockListIcon("", enmBorderStyle.None, enmCompactionSet.VeryCompact)
+            objDBLIconArea.ctlVisual.intBottomPad = 0
 
             mobjImage = New clsUDBitmap(enmLib.tick, "DataForm")
             mobjImage.ctlVisual.intBottomPad = 20
 
-            objDBLighArea.AddDataControl(mobjImage)
+            objDBLIconArea.AddDataControl(mobjImage)
             mobjText = New clsUDString(vstrText, enmString.Label)
-            objDBLighArea.AddDataControl(mobjText)
+            objDBLIconArea.AddDataControl(mobjText)
             mobjText.ctlVisual.intBottomPad = 20
 
             objDBLText = New clsDataBlockList("", enmBorderStyle.Fixed3D, enmCompactionSet.VeryCompact, enmPositionSet.LeftUpper)
@@ -123,14 +123,14 @@ Partial Public Class clsAboutForm
             objDBLText.Locate(objText, enmPositionSet.BottomLeft)
             objDBLText.AddDataControl(mobjDesc)
 
-            objDBLighArea.AddDataControl(objDBLText)
+            objDBLIconArea.AddDataControl(objDBLText)
 
             ' FullName includes name, version, culture and public key token, not just the short
             ' name.
             mobjApp = New clsUDString(vasmAssembly.GetName.FullName, enmString.Label)
-            objDBLighArea.AddDataControl(mobjApp)
+            objDBLIconArea.AddDataControl(mobjApp)
 
-            AddDataControl(objDBLighArea)
+            AddDataControl(objDBLIconArea)
 
             Dim objSeparator As New clsUDString("", enmString.LabelSeparator)
             ' Reads mobjApp, so this must follow its creation above. The width is in separator

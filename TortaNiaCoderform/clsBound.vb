@@ -179,7 +179,7 @@ Friend Class clsBound
 	''' Makes this box the smallest rectangle covering both boxes. The local X and Y hide the
 	''' fields, so Me. reaches the fields.
 	''' </summary>
-	Friend Sub objUnion(ByVal vobjBounds As clsBound)
+	Friend Sub Union(ByVal vobjBounds As clsBound)
 		Dim intX As Integer
 		Dim intY As Integer
 		Try

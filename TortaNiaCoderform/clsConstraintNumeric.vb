@@ -10,7 +10,7 @@ Public Class clsConstraintNumeric
 
     'Provides the range constraint for the numeric UDType classes.
 
-    Private blnAllowNull As Boolean
+    Private mblnAllowNull As Boolean
     Private mstrMessage As String
     Private mfunValidate As blnValidateNumeric
 
@@ -65,7 +65,7 @@ Public Class clsConstraintNumeric
             mdblMin = vdblMin
             mdblMax = vdblMax
             mblnInvert = vblnInvert
-            blnAllowNull = False
+            mblnAllowNull = False
 
             ' When the default marker is passed, a localised range message is built from the
             ' bounds already stored.
@@ -94,7 +94,7 @@ Public Class clsConstraintNumeric
 
                     mfunValidate = AddressOf blnValidateInteger
                     ' Only the _OR_NULL variant accepts an empty string; the plain one rejects it.
-                    blnAllowNull = venmConstraintType = enmCONSTRAINT_NUMERIC.POSITIVE_INTEGER_OR_NULL
+                    mblnAllowNull = venmConstraintType = enmCONSTRAINT_NUMERIC.POSITIVE_INTEGER_OR_NULL
 
                     If vstrMessage = mstrDEFAULT_MESSAGE Then
                         strMessage = strRes("MSG_CONSTRAINT_INTEGER_RANGE", mdblMin, mdblMax)
@@ -107,7 +107,7 @@ Public Class clsConstraintNumeric
                     mdblMax = Double.MaxValue
 
                     mfunValidate = AddressOf blnValidateReal
-                    blnAllowNull = venmConstraintType = enmCONSTRAINT_NUMERIC.POSITIVE_REAL_OR_NULL
+                    mblnAllowNull = venmConstraintType = enmCONSTRAINT_NUMERIC.POSITIVE_REAL_OR_NULL
 
                     If vstrMessage = mstrDEFAULT_MESSAGE Then
                         strMessage = strRes("MSG_CONSTRAINT_REAL_RANGE", mdblMin, mdblMax)
@@ -129,7 +129,7 @@ Public Class clsConstraintNumeric
         'Used for custom constraint checks
 
         Try
-            blnAllowNull = False
+            mblnAllowNull = False
             strMessage = vstrMessage
             mfunValidate = vblnDelegateValidate
         Catch exc As Exception
@@ -151,7 +151,7 @@ Public Class clsConstraintNumeric
                 Return False
             End Try
             ' CStr(Nothing) gives Nothing, which VB compares equal to "", so a null value follows
-            ' the blnAllowNull rule.
+            ' the mblnAllowNull rule.
             Return mfunValidate(strValue)
         Catch exc As Exception
             Throw
@@ -165,7 +165,7 @@ Public Class clsConstraintNumeric
             mdblMin = vintMin
             mdblMax = vintMax
             mblnInvert = vblnInvert
-            blnAllowNull = False
+            mblnAllowNull = False
 
             If vstrMessage = mstrDEFAULT_MESSAGE Then
                 vstrMessage = strRes("MSG_CONSTRAINT_INTEGER_RANGE", mdblMin, mdblMax)
@@ -186,7 +186,7 @@ Public Class clsConstraintNumeric
         Try
             ' The empty test runs before Trim, so whitespace-only input trims to nothing and is
             ' rejected below even when nulls are allowed.
-            If vstrValue = "" Then Return blnAllowNull
+            If vstrValue = "" Then Return mblnAllowNull
 
             vstrValue = Trim(vstrValue)
             'Remove the minus sign from the input to allow number tests
@@ -224,7 +224,7 @@ Public Class clsConstraintNumeric
         Dim dblNumber As Double
 
         Try
-            If vstrValue = "" Then Return blnAllowNull
+            If vstrValue = "" Then Return mblnAllowNull
             ' CDbl parses with the current culture. Text it cannot parse is rejected. There is no
             ' Trim here, and only exactly "" counts as empty.
             If Not IsNumeric(vstrValue) Then Return False

@@ -87,11 +87,11 @@ Public Class clsCoreCheckBlock
         CommonNew(Nothing)
 
         Try
-            Dim strChar As String
+            Dim strOption As String
             ' Each comma-separated entry of vstrOptionsCSV, trimmed, becomes its own choice.
-            For Each strChar In Split(vstrOptionsCSV, strCOMMA)
+            For Each strOption In Split(vstrOptionsCSV, strCOMMA)
 
-                AddChoice(strChar.Trim)
+                AddChoice(strOption.Trim)
             Next
         Catch vobjException As Exception
 

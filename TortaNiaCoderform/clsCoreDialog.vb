@@ -4,7 +4,7 @@ Partial Public Class clsCoreDialog
     Private mobjDataBlockList As clsDataBlockList  
     Private mobjUDString As clsUDString
 
-    Private Const vstrTAG As String = "_CoreDialog"
+    Private Const mstrTAG As String = "_CoreDialog"
 
     ''' <summary>
     ''' A borderless list holding a single label. Show fills the label and the caption before
@@ -16,7 +16,7 @@ Partial Public Class clsCoreDialog
         MyBase.New(strEMPTY, enmFormStyle.OptionsDialog, venmButtonTypes, enmCompactionSet.Compact, venmButtonLocation)
         Try
 
-            strTag = vstrTAG
+            strTag = mstrTAG
 
             ctlVisualContainer.intTopMargin = 10
             ctlVisualContainer.intBottomMargin = 10
@@ -24,7 +24,7 @@ Partial Public Class clsCoreDialog
             mobjDataBlockList = New clsDataBlockList(strEMPTY, enmBorderStyle.None)
             ' The label carries the same tag as the form itself, no caption beside it, and widths
             ' of -2, so it sizes itself to the message.
-            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, vstrTAG, -2, -2, enmString.Label)
+            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, mstrTAG, -2, -2, enmString.Label)
 
 
             AddDataControl(mobjDataBlockList)

@@ -59,19 +59,19 @@ Public Class clsCoreStringBlock
             '#NOTES: - will *always* work with strings! Could produce a new Constant for that. Not just a shortcut then. (why not??)
             '        - could do a intIntputBoxWidth thing (such that objAddString can assume 'String'). No! More Consistent.
 
-            Dim FieldArray() As String
+            Dim astrFields() As String
             Dim intCount As Integer
 
 
             ' Split keeps empty entries: "Name,,Town" gives three fields, the middle one with an
             ' empty caption. An empty list gives one field with an empty caption.
-            FieldArray = Split(vstrFieldList, vstrDelimiter)
+            astrFields = Split(vstrFieldList, vstrDelimiter)
 
-            For intCount = 0 To FieldArray.Length - 1
+            For intCount = 0 To astrFields.Length - 1
 
                 ' Duplicate entries give controls with the same tag. The same width is passed for
                 ' both width arguments.
-                strField = FieldArray(intCount)
+                strField = astrFields(intCount)
 
                 ' NOTE: This assumes String (so far) [because you cannot reasonably query x fields for 'an object'.]
 

@@ -41,14 +41,14 @@ Public Class clsDataButton
     ''' "&lt;vstrCaption&gt;" marks that no tag was given, and CommonNew then uses the caption.
     ''' MyBase.New still receives the marker text before strTag is overwritten.
     ''' </summary>
-    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vsglDataWidth As Integer = 8, Optional ByVal vsglDataHeight As Integer = 1, Optional ByVal vobjCommandData As clsDataControl = Nothing, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
+    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vintDataWidth As Integer = 8, Optional ByVal vintDataHeight As Integer = 1, Optional ByVal vobjCommandData As clsDataControl = Nothing, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
         MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
-        CommonNew(strCaption, vblnAddPad, strTag, vsglDataWidth, vsglDataHeight, Nothing, vobjCommandData, venmVisualType)
+        CommonNew(strCaption, vblnAddPad, strTag, vintDataWidth, vintDataHeight, Nothing, vobjCommandData, venmVisualType)
     End Sub
 
-    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, Optional ByVal vsglDataWidth As Integer = 8, Optional ByVal vsglDataHeight As Integer = 1, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
+    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, Optional ByVal vintDataWidth As Integer = 8, Optional ByVal vintDataHeight As Integer = 1, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
         MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
-        CommonNew(strCaption, vblnAddPad, strTag, vsglDataWidth, vsglDataHeight, vdlgHandler, Nothing, venmVisualType)
+        CommonNew(strCaption, vblnAddPad, strTag, vintDataWidth, vintDataHeight, vdlgHandler, Nothing, venmVisualType)
     End Sub
 
     Public Sub AddClickHandler(ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler)
@@ -64,7 +64,7 @@ Public Class clsDataButton
         End Try
     End Sub
 
-    Private Sub CommonNew(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vsglDataWidth As Integer, ByVal vsglDataHeight As Integer, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, ByVal vobjCommandData As clsDataControl, ByVal venmVisualType As enmButton)
+    Private Sub CommonNew(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vintDataWidth As Integer, ByVal vintDataHeight As Integer, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, ByVal vobjCommandData As clsDataControl, ByVal venmVisualType As enmButton)
         Try
             If vstrTag = "<vstrCaption>" Then
                 vstrTag = vstrCaption
@@ -81,8 +81,8 @@ Public Class clsDataButton
             ' capped at 200 by 20.
             If venmVisualType <> enmButton.Custom Then
                 objValue = strCaption
-                sglDataWidth = vsglDataWidth
-                sglDataHeight = vsglDataHeight
+                sglDataWidth = vintDataWidth
+                sglDataHeight = vintDataHeight
                 sglDataWidthMax = 200
                 sglDataHeightMax = 20
             End If

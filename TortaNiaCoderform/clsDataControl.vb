@@ -853,7 +853,7 @@ Public MustInherit Class clsDataControl
     ByVal vstrCaption As String, _
     ByVal vstrItems As String, _
     ByVal venmMenuSiting As enmMenuSitingSet, _
-        ByVal strDelimiter As String) _
+        ByVal vstrDelimiter As String) _
         As clsDataMenu
 
         Dim objTopMenu As clsDataMenu
@@ -863,10 +863,10 @@ Public MustInherit Class clsDataControl
         Try
             objTopMenu = objAddDataMenu(vstrCaption, "<vstrCaption>", venmMenuSiting)
 
-            ' Items are split on strDelimiter and trimmed, and each item's text is also its tag.
+            ' Items are split on vstrDelimiter and trimmed, and each item's text is also its tag.
             ' For example, "Yes, No ,Maybe" gives Yes, No and Maybe. Empty input or doubled
             ' delimiters give items with empty text.
-            For Each strMenuItem In Split(vstrItems, strDelimiter)
+            For Each strMenuItem In Split(vstrItems, vstrDelimiter)
                 strMenuItem = Trim(strMenuItem)
                 objMenuItem = New clsDataMenu(strMenuItem, strMenuItem)
                 objMenuItem.enmMenuSiting = venmMenuSiting

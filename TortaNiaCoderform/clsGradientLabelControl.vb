@@ -130,7 +130,7 @@ Public Class clsGradientLabelControl
     '- . control
     Public Sub New(Optional ByVal vstrCaption As String = "", _
                    Optional ByVal vintLength As Integer = -1, _
-                   Optional ByVal vsglDataHeight As Integer = -1)
+                   Optional ByVal vintHeight As Integer = -1)
 
         MyBase.New()
 
@@ -150,13 +150,13 @@ Public Class clsGradientLabelControl
             Me.SuspendLayout()
 
             '- Set Height
-            If vsglDataHeight = -1 Then
+            If vintHeight = -1 Then
                 ' CInt is applied before doubling: a text height of 16.4 gives 16 × 2 = 32
                 ' pixels.
                 Me.Height = CInt(szfLabelDimensions.Height) * mintFATNESS_FACTOR
             Else
-                ' vsglDataHeight is an Integer in pixels here, not a line count.
-                Me.Height = vsglDataHeight
+                ' vintHeight is in pixels here, not a line count.
+                Me.Height = vintHeight
             End If
             '- Set Width
             If vintLength = -1 Then
@@ -271,7 +271,7 @@ Public Class clsGradientLabelControl
     ''' <summary>
     ''' Repaints on every resize so the gradient and centred text follow the new size.
     ''' </summary>
-    Private Sub clsSeparatorControl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub clsGradientLabelControl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         Me.Refresh()
 

@@ -127,8 +127,8 @@ Friend Class clsPacker
             For Each objVisual As clsVisual In vcolVisuals
 
                 '- Local variables
-                Dim bnYControlBox As clsBound
-                bnYControlBox = objVisual.objNeighbourhood
+                Dim bndControlBox As clsBound
+                bndControlBox = objVisual.objNeighbourhood
 
                 '- calculate (x,y) position of this control in the list.
 
@@ -184,7 +184,7 @@ Friend Class clsPacker
                 End Select
 
                 '- Build up the bounds of the larger list.
-                robjBoundingBox.objUnion(bnYControlBox)
+                robjBoundingBox.Union(bndControlBox)
 
             Next objVisual
 
@@ -214,17 +214,17 @@ Friend Class clsPacker
             For Each objControl In vcolBounders
 
                 '- Local variables
-                Dim bnBorderBounding As clsBound
+                Dim bndBorderBounding As clsBound
 
-                bnBorderBounding = objControl.objNeighbourhood
+                bndBorderBounding = objControl.objNeighbourhood
 
                 '- Get the offset of the border from the bounding box
                 '-   according to its position.
-                robjBoundingBox.GetOffset(bnBorderBounding, objControl.enmPosition, objControl.blnPositionInside, intXOffset, intYOffset)
+                robjBoundingBox.GetOffset(bndBorderBounding, objControl.enmPosition, objControl.blnPositionInside, intXOffset, intYOffset)
 
                 objControl.MoveParty(intXOffset, intYOffset, False, 0, 0)
 
-                robjBoundingBox.objUnion(objControl.objNeighbourhood)
+                robjBoundingBox.Union(objControl.objNeighbourhood)
 
             Next objControl
 

@@ -18,16 +18,16 @@ Friend Class clsPortedCheckChoice
                ' One slot per control on the canvas. It is trimmed below to the number of boxes
                ' actually found checked.
                Dim aintValue(mctlCanvas.Controls.Count) As Integer
-               Dim vobjControl As CheckBox
+               Dim chkControl As CheckBox
                Dim intCounter As Integer
 
                Try
-                   For Each vobjControl In mctlCanvas.Controls
+                   For Each chkControl In mctlCanvas.Controls
                        ' This filters to only include checkboxes.
-                       If TypeOf vobjControl Is CheckBox AndAlso vobjControl.Checked Then
+                       If TypeOf chkControl Is CheckBox AndAlso chkControl.Checked Then
                            ' Name holds the box's gamut index as set in MakeControl, so
                            ' converting it back gives the choice's position.
-                           aintValue(intCounter) = CType(vobjControl.Name, Integer)
+                           aintValue(intCounter) = CType(chkControl.Name, Integer)
                            intCounter = intCounter + 1
                        End If
                    Next
@@ -49,15 +49,15 @@ Friend Class clsPortedCheckChoice
                ' Uncheck all others.
 
                Dim aintValue() As Integer
-               Dim vobjControl As CheckBox
-               Dim vctlControl As Windows.Forms.Control
+               Dim chkControl As CheckBox
+               Dim ctlControl As Windows.Forms.Control
 
                Try
                    aintValue = CType(Value, Integer())
-                   For Each vctlControl In mctlCanvas.Controls
-                       If TypeOf vctlControl Is CheckBox Then
-                           vobjControl = CType(vctlControl, CheckBox)
-                           vobjControl.Checked = (Array.IndexOf(aintValue, CInt(vctlControl.Name)) > -1)
+                   For Each ctlControl In mctlCanvas.Controls
+                       If TypeOf ctlControl Is CheckBox Then
+                           chkControl = CType(ctlControl, CheckBox)
+                           chkControl.Checked = (Array.IndexOf(aintValue, CInt(ctlControl.Name)) > -1)
                        End If
                    Next
                Catch e As Exception
@@ -112,37 +112,37 @@ Friend Class clsPortedCheckChoice
            ' Comments:
            ' Goes through the gamut array, making checkboxes for labels.
 
-           Dim vintCounter As Integer
-           Dim vctlCheckbox As CheckBox
-           Dim vstrText As String
+           Dim intCounter As Integer
+           Dim chkChoice As CheckBox
+           Dim strText As String
 
            Try
 
-               For Each vstrText In mstrGamut
-                   vctlCheckbox = New CheckBox
+               For Each strText In mstrGamut
+                   chkChoice = New CheckBox
 
                    ' Layout is held off while the box is set up and placed. ResumeLayout(False)
                    ' skips an immediate layout pass.
-                   vctlCheckbox.SuspendLayout()
+                   chkChoice.SuspendLayout()
 
                    ' Set the option's index - the number that it represents in the checked list.
-                   vctlCheckbox.Name = CStr(vintCounter)
+                   chkChoice.Name = CStr(intCounter)
 
-                   vctlCheckbox.Text = vstrText
+                   chkChoice.Text = strText
 
                    ' Text width plus a 30-pixel margin, so a 60-pixel label gives a 90-pixel
                    ' checkbox.
-                   vctlCheckbox.Width = intStringWidth(vstrText, vctlCheckbox.Font) + 30
+                   chkChoice.Width = intStringWidth(strText, chkChoice.Font) + 30
 
-                   AddSingleControl(vctlCheckbox)
+                   AddSingleControl(chkChoice)
 
-                   vctlCheckbox.ResumeLayout(False)
+                   chkChoice.ResumeLayout(False)
 
                    ' The constructor sets objValue after this runs, so boxes that start checked
                    ' already raise the change notice during construction.
-                   AddHandler vctlCheckbox.CheckedChanged, AddressOf Me.onSelectedIndexChanged
+                   AddHandler chkChoice.CheckedChanged, AddressOf Me.onSelectedIndexChanged
 
-                   vintCounter = vintCounter + 1
+                   intCounter = intCounter + 1
                Next
 
                ' Called once after all boxes are added, because it sizes the canvas from the

@@ -62,10 +62,10 @@ Friend Class clsPortedCheckedListbox
 
     Friend Sub New(ByVal vastrGamut() As String, _
         ByVal vintValue() As Integer, _
-        ByVal vmblnMultiSelection As Boolean)
+        ByVal vblnMultiSelection As Boolean)
 
         Try
-            mblnMultiSelection = vmblnMultiSelection
+            mblnMultiSelection = vblnMultiSelection
 
             lstCheckedListbox = New CheckedListBox
             ' The same instance is stored in the base's lstListbox, so the base's gamut

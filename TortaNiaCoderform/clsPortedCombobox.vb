@@ -76,16 +76,16 @@ Friend Class clsPortedCombobox
 #End Region
 
     Protected Friend Overrides Function ctlGenerateControl() As Windows.Forms.Control
-        Dim vstrWidestString As String
+        Dim strWidest As String
 
         Try
             ' DropDownList lets the user only pick from the gamut, not type free text.
             cboCombobox.DropDownStyle = ComboBoxStyle.DropDownList
 
-            ' vstrWidestString is filled only when sglDataWidth is -1. Otherwise it stays
+            ' strWidest is filled only when sglDataWidth is -1. Otherwise it stays
             ' Nothing.
-            SetDataBounds(vstrWidestString)
-            SetControlSize(vstrWidestString)
+            SetDataBounds(strWidest)
+            SetControlSize(strWidest)
 
             ctlGenerateControl = cboCombobox
         Catch e As Exception

@@ -16,7 +16,7 @@ Friend Class clsPortedListView
     ''' Passed in as sglDataHeight, which SetSize treats as a row count and caps at
     ''' sglDataHeightMax.
     ''' </summary>
-    Private Const vintDEFAULT_LISTIEW_HEIGHT As Integer = 200
+    Private Const mintDEFAULT_LISTVIEW_HEIGHT As Integer = 200
     ''' <summary>
     ''' Used when the height works out to 0 rows, so an empty table still takes up space.
     ''' </summary>
@@ -101,14 +101,14 @@ Friend Class clsPortedListView
 
 #Region "Instantiation"
 
-    Friend Sub New(ByVal vstrFormat As String, Optional ByVal vsglDataHeight As Integer = vintDEFAULT_LISTIEW_HEIGHT)
+    Friend Sub New(ByVal vstrFormat As String, Optional ByVal vintDataHeight As Integer = mintDEFAULT_LISTVIEW_HEIGHT)
 
         Try
             mblnCreated = False
 
             ' Set before ctlGenerateControl so that SetSize uses it. A value of -1 sizes the
             ' view to the table's row count.
-            sglDataHeight = vsglDataHeight
+            sglDataHeight = vintDataHeight
 
             lsvListView = New ListView
             mctlWindowsControl = lsvListView

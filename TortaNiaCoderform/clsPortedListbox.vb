@@ -64,10 +64,10 @@ Friend Class clsPortedListbox
 
     Friend Sub New(ByVal vastrGamut() As String, _
         ByVal vintValue() As Integer, _
-        ByVal vmblnMultiSelection As Boolean)
+        ByVal vblnMultiSelection As Boolean)
 
         Try
-            mblnMultiSelection = vmblnMultiSelection
+            mblnMultiSelection = vblnMultiSelection
 
             ' The list box must exist before astrGamut fills it and objValue selects in it.
             lstListbox = New ListBox

@@ -64,7 +64,7 @@ Friend MustInherit Class clsPortedListboxBase
 #End Region
 
        Protected Friend Overrides Function ctlGenerateControl() As Windows.Forms.Control
-           Dim vstrWidestString As String
+           Dim strWidest As String
 
            Try
                ' MultiExtended allows Shift and Ctrl range selection. One allows a single item.
@@ -74,9 +74,9 @@ Friend MustInherit Class clsPortedListboxBase
                    lstListbox.SelectionMode = SelectionMode.One
                End If
 
-               ' vstrWidestString stays Nothing unless sglDataWidth is -1.
-               SetDataBounds(vstrWidestString)
-               SetControlSize(vstrWidestString)
+               ' strWidest stays Nothing unless sglDataWidth is -1.
+               SetDataBounds(strWidest)
+               SetControlSize(strWidest)
 
                ctlGenerateControl = lstListbox
            Catch e As Exception

@@ -15,7 +15,7 @@ Public Class clsSeparatorControl
     Private msglDataWidth As Single
     Private mstrCaption As String
 
-    Private mpen1 As System.Drawing.Pen
+    Private mpenLine As System.Drawing.Pen
     Private mfntArial As System.Drawing.Font
 
 #End Region '_VB Fields
@@ -129,7 +129,7 @@ Public Class clsSeparatorControl
             'MeasureString
             mfntArial = New System.Drawing.Font("Arial", 8.25F)
             ' OnPaint overwrites the pen colour, so only the pen width of 1 matters.
-            mpen1 = New System.Drawing.Pen(Me.ForeColor, 1)
+            mpenLine = New System.Drawing.Pen(Me.ForeColor, 1)
 
 
         Catch vobjException As Exception
@@ -209,8 +209,8 @@ Public Class clsSeparatorControl
         'NOTE: This is a *very* weak font requirement.(Arial 8.25), but BaseFont still exists (as it is OURS!)
 
         Dim sglProportionalBarWidth As Single
-        Dim sglLine2DivisionX As Single
-        Dim sglLine2DivisionY As Single
+        Dim sglLineX As Single
+        Dim sglLineY As Single
 
         Try
 
@@ -228,18 +228,18 @@ Public Class clsSeparatorControl
 
                 ' The rule starts 2 pixels right of the caption and sits at half the text height.
                 ' Without a caption both stay 0, so the rule runs along the top edge.
-                sglLine2DivisionX = sizfFont.Width + 2
-                sglLine2DivisionY = sizfFont.Height / 2
+                sglLineX = sizfFont.Width + 2
+                sglLineY = sizfFont.Height / 2
             End If
 
             ' Subtracts the caption offset, so the line always ends at the control's right edge.
-            sglProportionalBarWidth = Me.Width - sglLine2DivisionX
+            sglProportionalBarWidth = Me.Width - sglLineX
 
-            mpen1.Color = System.Drawing.Color.Gray
-            vobjEventArgs.Graphics.DrawLine(mpen1, sglLine2DivisionX, sglLine2DivisionY, sglLine2DivisionX + sglProportionalBarWidth, sglLine2DivisionY)
+            mpenLine.Color = System.Drawing.Color.Gray
+            vobjEventArgs.Graphics.DrawLine(mpenLine, sglLineX, sglLineY, sglLineX + sglProportionalBarWidth, sglLineY)
 
-            mpen1.Color = System.Drawing.Color.White
-            vobjEventArgs.Graphics.DrawLine(mpen1, sglLine2DivisionX, sglLine2DivisionY + 1, sglLine2DivisionX + sglProportionalBarWidth, sglLine2DivisionY + 1)
+            mpenLine.Color = System.Drawing.Color.White
+            vobjEventArgs.Graphics.DrawLine(mpenLine, sglLineX, sglLineY + 1, sglLineX + sglProportionalBarWidth, sglLineY + 1)
 
             Me.ResumeLayout(False)
 

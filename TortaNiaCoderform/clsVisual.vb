@@ -308,7 +308,7 @@ Public Class clsVisual
         bndNeighbourhood.GetOffset(cvisX.objNeighbourhood, cvisX.enmPosition, cvisX.blnPositionInside, intX, intY)
 
         cvisX.MoveParty(intX, intY, False)
-        bndNeighbourhood.objUnion(cvisX.objNeighbourhood)
+        bndNeighbourhood.Union(cvisX.objNeighbourhood)
       Next
 
       Me.objNeighbourhood = bndNeighbourhood

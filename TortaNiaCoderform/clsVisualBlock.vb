@@ -51,8 +51,8 @@ Public Class clsVisualBlock
     Dim ctlControl As Control
     Dim uscContainer As UserControl
     Dim intControlIndex As Integer
-    Dim actlDCTemp As TortaNia.Coderform.clsDataControl
-    Dim bndTemp As clsBound
+    Dim objDataControl As TortaNia.Coderform.clsDataControl
+    Dim bndPacked As clsBound
 
     Try
 
@@ -64,15 +64,15 @@ Public Class clsVisualBlock
 
         ctlWindowsControl.SuspendLayout()
 
-        For Each actlDCTemp In objDataBlock.objDataControlCollection
-          actlControls(intControlIndex) = actlDCTemp.ctlGenerateControl()
+        For Each objDataControl In objDataBlock.objDataControlCollection
+          actlControls(intControlIndex) = objDataControl.ctlGenerateControl()
           intControlIndex += 1
         Next
 
         uscContainer.Controls.AddRange(actlControls)
 
         ' Pack runs before the tab-index pass below, which reads each control's Top and Left.
-        bndTemp = Pack()
+        bndPacked = Pack()
 
         ' Indices below 500 are replaced with 500 + Top * 1000 + Left, which gives reading order
         ' while Left stays under 1000. Top 2 and Left 35 give 2535. Indices already at 500 or
@@ -81,8 +81,8 @@ Public Class clsVisualBlock
           If ctlControl.TabIndex < 500 Then ctlControl.TabIndex = 500 + (ctlControl.Top * 1000) + ctlControl.Left
         Next
 
-        uscContainer.Width = bndTemp.intWidth
-        uscContainer.Height = bndTemp.intHeight
+        uscContainer.Width = bndPacked.intWidth
+        uscContainer.Height = bndPacked.intHeight
 
         AddWithMargins(uscContainer)
 
@@ -221,7 +221,7 @@ Public Class clsVisualBlock
             intX = intX + cvisVisual.objNeighbourhood.intWidth
         End Select
 
-        robjBoundingBox.objUnion(bndBox)
+        robjBoundingBox.Union(bndBox)
 
       Next
 
@@ -249,7 +249,7 @@ Public Class clsVisualBlock
         robjBoundingBox.GetOffset(bndBox, cvisVisual.enmPosition, cvisVisual.blnPositionInside, intX, intY)
 
         cvisVisual.MoveParty(intX, intY, False)
-        robjBoundingBox.objUnion(cvisVisual.objNeighbourhood)
+        robjBoundingBox.Union(cvisVisual.objNeighbourhood)
       Next
 
     Catch ex As Exception

@@ -6,7 +6,7 @@ Friend Class clsVisualCollection
   Inherits CollectionBase
 
 
-  Friend Default ReadOnly Property CVis(ByVal vintIndex As Integer) As clsVisual
+  Friend Default ReadOnly Property Item(ByVal vintIndex As Integer) As clsVisual
 
     Get
       Return DirectCast(InnerList(vintIndex), clsVisual)

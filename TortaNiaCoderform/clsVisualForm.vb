@@ -11,9 +11,9 @@ Public Class clsVisualForm : Inherits System.Windows.Forms.Form
 	''' The style sets only the boxes, border and start position. A style not listed keeps the Form
 	''' defaults.
 	''' </summary>
-	Friend Sub New(ByVal vmobjDataForm As clsDataForm, ByVal venmFormStyle As enmFormStyle)
+	Friend Sub New(ByVal vobjDataForm As clsDataForm, ByVal venmFormStyle As enmFormStyle)
 		Try
-			Me.mobjDataForm = vmobjDataForm
+			Me.mobjDataForm = vobjDataForm
 
 			Me.SuspendLayout()
 			Select Case venmFormStyle

@@ -8,14 +8,14 @@ Public Class clsVisualLeaves : Inherits clsVisualContainer
 	Dim WithEvents mtclTabControl As System.Windows.Forms.TabControl
 	Dim mobjDataLeaves As clsDataLeaves
 
-	Friend Sub New(ByVal vmobjDataLeaves As clsDataLeaves)
-		MyBase.New(enmBorderStyle.None, vmobjDataLeaves.strCaption)
+	Friend Sub New(ByVal vobjDataLeaves As clsDataLeaves)
+		MyBase.New(enmBorderStyle.None, vobjDataLeaves.strCaption)
 		Try
 			Me.intTopMargin = 0
 			Me.intBottomMargin = 0
 			Me.intLeftMargin = 5
 			Me.intRightMargin = 5
-			Me.mobjDataLeaves = vmobjDataLeaves
+			Me.mobjDataLeaves = vobjDataLeaves
 		Catch expError As Exception
 			Throw
 		End Try
@@ -43,7 +43,7 @@ Public Class clsVisualLeaves : Inherits clsVisualContainer
 				bndMembersBounds.intHeight = ctlContainedControl.Height
 				' bndBounds collects the union of every child size so far. Each new page, and the
 				' tab control, is sized to the largest child seen up to that point.
-				bndBounds.objUnion(bndMembersBounds)
+				bndBounds.Union(bndMembersBounds)
 				tbsNewTabPage = New TabPage()
 				tbsNewTabPage.Name = objDataControl.strTag
 				tbsNewTabPage.Text = objDataControl.strCaption

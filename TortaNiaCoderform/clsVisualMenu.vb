@@ -133,9 +133,9 @@ Class clsVisualMenu
 		Dim bshBackground As Brush
 		Dim bshText As Brush
 		Dim imgDisabled As Image
-		Dim flt_text As RectangleF
-		Dim rct_bevel As Rectangle
-		Dim sngTextTop As Single
+		Dim rcfText As RectangleF
+		Dim rctBevel As Rectangle
+		Dim sglTextTop As Single
 
 		Try
 			' Mono asks a hidden item to draw itself too; Windows never does.
@@ -148,7 +148,7 @@ Class clsVisualMenu
 			End If
 
 			' Text starts 30 pixels in, clearing the 22-pixel bevel and the icon.
-			flt_text = New System.Drawing.RectangleF(E.Bounds.Left + 30, E.Bounds.Top, E.Bounds.Width - 30, E.Bounds.Height)
+			rcfText = New System.Drawing.RectangleF(E.Bounds.Left + 30, E.Bounds.Top, E.Bounds.Width - 30, E.Bounds.Height)
 
 			' Highlight only when selected and enabled. A disabled item draws the same whether
 			' selected or not.
@@ -172,10 +172,10 @@ Class clsVisualMenu
 					E.Graphics.DrawIcon(Me.icoIcon, E.Bounds.Left + 2, E.Bounds.Top + 2)
 				End If
 			Else
-				rct_bevel = New Rectangle(E.Bounds.Left, E.Bounds.Top, 22, E.Bounds.Height)
+				rctBevel = New Rectangle(E.Bounds.Left, E.Bounds.Top, 22, E.Bounds.Height)
 				' Horizontal gradient across the 22-pixel bevel column only, from the left colour
 				' to the right colour.
-				bshBevel = Me.GetGradientBrush(rct_bevel, Me.colBevelLeftColour, Me.colBevelRightColour)
+				bshBevel = Me.GetGradientBrush(rctBevel, Me.colBevelLeftColour, Me.colBevelRightColour)
 
 				E.Graphics.FillRectangle(bshBevel, E.Bounds.Left, E.Bounds.Top, 22, E.Bounds.Height)
 				bshBevel.Dispose()
@@ -206,16 +206,16 @@ Class clsVisualMenu
 			End If
 
 			'set the actual text position of this item
-			sngTextTop = flt_text.Y + (flt_text.Height - Me.mszeText.Height) / 2
+			sglTextTop = rcfText.Y + (rcfText.Height - Me.mszeText.Height) / 2
 
 			If (E.State And DrawItemState.Disabled) = DrawItemState.Disabled Then
 				'paint the text in disabled state
 				bshText = New SolidBrush(SystemColors.GrayText)
-				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, bshText, flt_text.X, sngTextTop, Me.msftMenuItem)
+				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, bshText, rcfText.X, sglTextTop, Me.msftMenuItem)
 				bshText.Dispose()
 			Else
 				'paint the text normally
-				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, SystemBrushes.ControlText, flt_text.X, sngTextTop, Me.msftMenuItem)
+				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, SystemBrushes.ControlText, rcfText.X, sglTextTop, Me.msftMenuItem)
 			End If
 
 		Catch expError As Exception
@@ -229,11 +229,11 @@ Class clsVisualMenu
 		'paints the header part of menu items that have sub-items associated with them
 
 		Dim bshBackground As Brush
-		Dim flt_text As RectangleF
-		Dim sngTextTop As Single
+		Dim rcfText As RectangleF
+		Dim sglTextTop As Single
 
 		Try
-			flt_text = New System.Drawing.RectangleF(E.Bounds.Left + 5, E.Bounds.Top, E.Bounds.Width, E.Bounds.Height)
+			rcfText = New System.Drawing.RectangleF(E.Bounds.Left + 5, E.Bounds.Top, E.Bounds.Width, E.Bounds.Height)
 
 			If (E.State And DrawItemState.Selected) = DrawItemState.Selected And (E.State And DrawItemState.Disabled) <> DrawItemState.Disabled Then
 				bshBackground = New SolidBrush(Me.colSelectedColour)
@@ -245,16 +245,16 @@ Class clsVisualMenu
 			End If
 
 			'set the actual text position this item
-			sngTextTop = flt_text.Y + (flt_text.Height - Me.mszeText.Height) / 2
+			sglTextTop = rcfText.Y + (rcfText.Height - Me.mszeText.Height) / 2
 
 			If (E.State And DrawItemState.Disabled) = DrawItemState.Disabled Then
 				'paint the text disabled
 				bshBackground = New SolidBrush(SystemColors.GrayText)
-				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, bshBackground, flt_text.X, sngTextTop, Me.msftMenuItem)
+				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, bshBackground, rcfText.X, sglTextTop, Me.msftMenuItem)
 				bshBackground.Dispose()
 			Else
 				'paint the text normally
-				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, SystemBrushes.ControlText, flt_text.X, sngTextTop, Me.msftMenuItem)
+				E.Graphics.DrawString(Me.AppendShortcut, SystemInformation.MenuFont, SystemBrushes.ControlText, rcfText.X, sglTextTop, Me.msftMenuItem)
 			End If
 
 		Catch expError As Exception

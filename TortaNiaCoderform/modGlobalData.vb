@@ -51,7 +51,7 @@ Friend Module modGlobalData
   Friend Const gintMAX_INTEGER As Integer = Integer.MaxValue
   Friend Const gdblMIN_DOUBLE As Double = Double.MinValue
   Friend Const gdblMAX_DOUBLE As Double = Double.MaxValue
-  Friend Const gdtmMIN_DATE As Date = #1/1/1900#
+  Friend Const gdatMIN_DATE As Date = #1/1/1900#
   Friend Const gdatMAX_DATE As Date = #1/31/9999#
 
   Friend Const gintDEFAULT_DATA_WIDTH_TEXTBOX As Integer = 30
