@@ -182,10 +182,10 @@ Friend Class clsPortedLabel
             ' intLineCount receives the line count and becomes the height in lines when none was set.
             strWideString = strWidestString(lblLabel.Text, ControlChars.Cr, intLineCount)
             ' -1 means "size from content", as set in the base constructor.
-            If CInt(Me.sglDataHeight) = -1 Then
+            If CInt(Me.sglDataHeight) = gintAUTOSIZE Then
                 sglDataHeight = intLineCount
             End If
-            If CInt(Me.sglDataWidth) = -1 Then
+            If CInt(Me.sglDataWidth) = gintAUTOSIZE Then
                 sglDataWidth = strWideString.Length
                 intWidth = intStringWidth(strWideString, lblLabel.Font) + 5
             Else
@@ -287,16 +287,16 @@ Friend Class clsPortedTextbox
         Dim strWideString As String
         Try
             strWideString = strWidestString(mtxtStringControl.Text, ControlChars.Cr, intLineCount)
-            If CInt(Me.sglDataHeight) = -1 Then
+            If CInt(Me.sglDataHeight) = gintAUTOSIZE Then
                 sglDataHeight = intLineCount
             End If
-            If CInt(Me.sglDataHeightMax) = -1 Then
-                sglDataHeightMax = 1
+            If CInt(Me.sglDataHeightMax) = gintAUTOSIZE Then
+                sglDataHeightMax = gintDEFAULT_DATA_HEIGHT_MAX_TEXTBOX
             End If
-            If CInt(Me.sglDataWidth) = -1 Then
+            If CInt(Me.sglDataWidth) = gintAUTOSIZE Then
                 sglDataWidth = strWideString.Length
             End If
-            If CInt(Me.sglDataWidthMax) = -1 Then
+            If CInt(Me.sglDataWidthMax) = gintAUTOSIZE Then
                 sglDataWidthMax = sglDataWidth
             End If
 
@@ -425,7 +425,7 @@ Friend Class clsPortedDateTimePicker
     Protected Friend Overrides Function ctlGenerateControl() As Control
         Try
             ' Without an explicit width the picker keeps its default width.
-            If Me.sglDataWidth <> -1 Then
+            If Me.sglDataWidth <> gintAUTOSIZE Then
                 mdtpDateTimePicker.Width = CInt(mdtpDateTimePicker.Font.SizeInPoints * 0.7 * sglDataWidth + 10)
             End If
             Return mdtpDateTimePicker

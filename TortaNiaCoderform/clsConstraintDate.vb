@@ -54,7 +54,7 @@ Public Class clsConstraintDate
         Try
             ' Now is taken once, at construction, so a long-lived constraint keeps comparing
             ' against that day.
-            If vdatStartDate = #1/1/1900# Then
+            If vdatStartDate = gdatMIN_DATE Then
                 'If the range only consists of an end date, the start date defaults to 'today' to 
                 'check that the entered date comes after 'today'
                 vdatStartDate = Now()
@@ -66,7 +66,7 @@ Public Class clsConstraintDate
             If vstrMessage = mstrDEFAULT_MESSAGE Then
                 ' This end date marks a range with no upper limit. It selects the "after" message
                 ' but is still used as the end of the range.
-                If mdatEndRange = #1/31/9999# Then
+                If mdatEndRange = gdatMAX_DATE Then
                     'After Message
                     vstrMessage = strRes("MSG_CONSTRAINT_DATE_AFTER", mdatStartRange.ToString("D"))
                 Else

@@ -83,7 +83,7 @@ Public Class clsConstraintNumeric
     End Sub
 
     Public Sub New(ByVal venmConstraintType As enmCONSTRAINT_NUMERIC, _
-            Optional ByVal vstrMessage As String = "<DefaultMessage>")
+            Optional ByVal vstrMessage As String = mstrDEFAULT_MESSAGE)
         Try
             Select Case venmConstraintType
 

@@ -21,7 +21,7 @@ Public Class clsConstraintString
     ''' </summary>
     Public Sub New(ByVal vintMinLength As Integer, _
                     Optional ByVal vintMaxLength As Integer = Int32.MaxValue, _
-                    Optional ByVal vstrMessage As String = "<DefaultMessage>", _
+                    Optional ByVal vstrMessage As String = mstrDEFAULT_MESSAGE, _
                     Optional ByVal vblnInvert As Boolean = False)
 
         Try
@@ -47,58 +47,57 @@ Public Class clsConstraintString
                     strMessage = strRes("MSG_CONSTRAINT_TELEPHONE_INTL")
                     ' Optional leading +, then at least five digits, spaces or parentheses, with
                     ' surrounding spaces allowed.
-                    mstrPattern = "^\s*\+?[\d\s()]{5,}\s*$"
+                    mstrPattern = gstrREGEX_TELEPHONE_INTL
 
                 Case enmCONSTRAINT_STRING.TELEPHONE_US
                     strMessage = strRes("MSG_CONSTRAINT_TELEPHONE_US")
                     ' Optional leading 1, an area code with or without parentheses, and dashes or
                     ' spaces as separators, e.g. "(555) 123-4567".
-                    mstrPattern = "^1?\s*-?\s*(\d{3}|\(\s*\d{3}\s*\))\s*-?\s*\d{3}\s*-?\s*\d{4}$"
+                    mstrPattern = gstrREGEX_TELEPHONE_US
 
                 Case enmCONSTRAINT_STRING.EMAIL_WEAK
                     strMessage = strRes("MSG_CONSTRAINT_EMAIL_WEAK")
-                    mstrPattern = "^\s*.+@.+\..+\s*$"
+                    mstrPattern = gstrREGEX_EMAIL_WEAK
 
                 Case enmCONSTRAINT_STRING.EMAIL_STRONG
                     strMessage = strRes("MSG_CONSTRAINT_EMAIL_STRONG")
-                    mstrPattern = "^([\w-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|" & _
-                                    "(([\w-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)$"
+                    mstrPattern = gstrREGEX_EMAIL_STRONG
 
                 Case enmCONSTRAINT_STRING.POSTCODE_UK
                     strMessage = strRes("MSG_CONSTRAINT_POSTCODE_UK")
                     ' Matching is case-sensitive, so postcodes must be in upper case.
-                    mstrPattern = "^(([A-Z]{1,2}\d{1,2})|([A-Z]{1,2}\d[A-Z]))\s?\d[ABDEFGHJLNPQRSTUWXYZ]{2}$"
+                    mstrPattern = gstrREGEX_POSTCODE_UK
 
                 Case enmCONSTRAINT_STRING.ALPHA
                     strMessage = strRes("MSG_CONSTRAINT_ALPHA")
                     ' The * quantifier lets an empty string pass.
-                    mstrPattern = "^[a-zA-Z ]*$"
+                    mstrPattern = gstrREGEX_ALPHA
 
                 Case enmCONSTRAINT_STRING.NUMERIC
                     strMessage = strRes("MSG_CONSTRAINT_NUMERIC")
-                    mstrPattern = "^([+-]{0,1}[\d]*\.{0,1}[\d]+)*$"
+                    mstrPattern = gstrREGEX_NUMERIC
 
                 Case enmCONSTRAINT_STRING.ALPHANUMERIC
                     strMessage = strRes("MSG_CONSTRAINT_ALPHANUMERIC")
-                    mstrPattern = "^\w+$"
+                    mstrPattern = gstrREGEX_ALPHANUMERIC
 
                 Case enmCONSTRAINT_STRING.ZIPCODE
                     strMessage = strRes("MSG_CONSTRAINT_ZIPCODE")
-                    mstrPattern = "^(\d{5}-\d{4}|\d{5})$"
+                    mstrPattern = gstrREGEX_ZIPCODE
 
                 Case enmCONSTRAINT_STRING.USERNAME_WEAK
                     strMessage = strRes("MSG_CONSTRAINT_USERNAME_WEAK")
                     ' Between 6 and 16 ASCII letters; digits and other characters fail.
-                    mstrPattern = "^[a-zA-Z]{6,16}$"
+                    mstrPattern = gstrREGEX_USERNAME_WEAK
 
                 Case enmCONSTRAINT_STRING.PASSWORD_WEAK
                     strMessage = strRes("MSG_CONSTRAINT_PASSWORD_WEAK")
                     ' Between 6 and 16 characters, none of them whitespace.
-                    mstrPattern = "^[^\s]{6,16}$"
+                    mstrPattern = gstrREGEX_PASSWORD_WEAK
 
                 Case enmCONSTRAINT_STRING.URL
                     strMessage = strRes("MSG_CONSTRAINT_URL")
-                    mstrPattern = "^(https?://)*([\w-]+\.)+[\w-]+(/[\w- ./?%&=]*)?$"
+                    mstrPattern = gstrREGEX_URL
 
             End Select
 
@@ -113,7 +112,7 @@ Public Class clsConstraintString
     ''' The pattern is used as given. Regex.Match succeeds on a match anywhere in the text unless
     ''' the pattern anchors itself with ^ and $.
     ''' </summary>
-    Public Sub New(ByVal vstrPattern As String, Optional ByVal vstrMessage As String = "<DefaultMessage>")
+    Public Sub New(ByVal vstrPattern As String, Optional ByVal vstrMessage As String = mstrDEFAULT_MESSAGE)
         Try
             strMessage = vstrMessage
             mstrPattern = vstrPattern
@@ -126,7 +125,7 @@ Public Class clsConstraintString
     ''' <summary>
     ''' Inversion is not applied to a delegate result.
     ''' </summary>
-    Public Sub New(ByVal vblnDelegateValidate As blnValidateString, Optional ByVal vstrMessage As String = "<DefaultMessage>")
+    Public Sub New(ByVal vblnDelegateValidate As blnValidateString, Optional ByVal vstrMessage As String = mstrDEFAULT_MESSAGE)
         Try
             strMessage = vstrMessage
             mfunValidate = vblnDelegateValidate

@@ -24,7 +24,7 @@ Partial Public Class clsCoreDialog
             mobjDataBlockList = New clsDataBlockList(strEMPTY, enmBorderStyle.None)
             ' The label carries the same tag as the form itself, no caption beside it, and widths
             ' of -2, so it sizes itself to the message.
-            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, mstrTAG, -2, -2, enmString.Label)
+            mobjUDString = mobjDataBlockList.objAddString(strEMPTY, strEMPTY, mstrTAG, gintDEFAULT, gintDEFAULT, enmString.Label)
 
 
             AddDataControl(mobjDataBlockList)

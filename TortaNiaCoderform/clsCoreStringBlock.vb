@@ -21,7 +21,7 @@ Public Class clsCoreStringBlock
         '
         '     -A series of Data rows (column) will be added aligned to right
 
-        CommonNew(vstrFieldList, strEMPTY, 30, enmBorderStyle.Rectangular, strCOMMA)
+        CommonNew(vstrFieldList, strEMPTY, gintDEFAULT_DATA_WIDTH_TEXTBOX, enmBorderStyle.Rectangular, strCOMMA)
 
     End Sub 'new
 

@@ -52,9 +52,9 @@ Public Class clsDataBlock
             ' Tag sentinels: "<vstrCaption>" copies the caption, and "<autotag>" makes a new GUID
             ' for each block, so tags differ even when captions match. Any other string is used as
             ' given.
-            If vstrTag = "<vstrCaption>" Then
+            If vstrTag = gstrDEFAULT_TO_CAPTION Then
                 Me.strTag = vstrCaption
-            ElseIf vstrTag = "<autotag>" Then
+            ElseIf vstrTag = gstrAUTO_TAG Then
                 Me.strTag = System.Guid.NewGuid.ToString
             Else
                 Me.strTag = vstrTag

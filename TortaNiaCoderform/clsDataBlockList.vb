@@ -29,7 +29,7 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
     End Sub
     Public Sub New(ByVal vstrCaption As String, ByVal venmBorder As enmBorderStyle, Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.Regular, _
                    Optional ByVal venmLabelPosition As enmPositionSet = enmPositionSet.LeftUpper, _
-                   Optional ByVal vstrTag As String = "<vstrCaption>")
+                   Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION)
         MyBase.New(vstrCaption, venmBorder, venmCompaction, vstrTag)
         Try
             'set defaults
@@ -136,7 +136,7 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         Return objAddString(vstrCaption, vstrInitialData, vstrCaption, -1, -1, venmVisualType)
     End Function
     Public Function objAddString(ByVal vstrCaption As String, ByVal vstrInitialData As String, _
-                Optional ByVal vstrTag As String = "<vstrCaption>", _
+                Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, _
                 Optional ByVal vintLength As Integer = -1, Optional ByVal vintMaxWidth As Integer = -1, _
                 Optional ByVal venmVisualType As enmString = enmString.Textbox) As clsUDString
         Try
@@ -148,8 +148,8 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
             If venmVisualType = enmString.Label Or venmVisualType = enmString.Textbox Then
                 ' A width of -1 means "use the default", which becomes 30 for both widths. These
                 ' are set after the control has been added.
-                If vintLength = -1 Then objAddString.sglDataWidth = 30
-                If vintMaxWidth = -1 Then objAddString.sglDataWidthMax = 30
+                If vintLength = -1 Then objAddString.sglDataWidth = gintDEFAULT_DATA_WIDTH_TEXTBOX
+                If vintMaxWidth = -1 Then objAddString.sglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_TEXTBOX
                 AddLabel(objAddString)
             End If
         Catch ex As Exception
@@ -157,8 +157,8 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
         End Try
     End Function
     Public Function objAddDate(ByVal vstrCaption As String) As clsUDDate
-        ' #1/1/1900# is the initial date when none is given.
-        Return objAddDate(vstrCaption, #1/1/1900#, vstrCaption)
+        ' gdatMIN_DATE is the initial date when none is given.
+        Return objAddDate(vstrCaption, gdatMIN_DATE, vstrCaption)
     End Function
     Public Function objAddDate(ByVal vstrCaption As String, ByVal vdatInitialData As Date, ByVal vstrTag As String) As clsUDDate
         Try
@@ -182,7 +182,7 @@ Public Class clsDataBlockList : Inherits clsDataBlockListBase
                     'no caption: don't add a label
                 Case Else
                     'add a label
-                    objLabel = New clsUDString(strCaption, strCaption, vobjLabelledControl.strTag, -1, -2, enmString.Label)
+                    objLabel = New clsUDString(strCaption, strCaption, vobjLabelledControl.strTag, gintAUTOSIZE, gintDEFAULT, enmString.Label)
                     ' The label is located before it is added, while the labelled control is
                     ' already in the collection.
                     objLabel.Locate(vobjLabelledControl, enmLabelPosition)

@@ -46,7 +46,7 @@ Public Class clsDataBlockListForm
     ''' </summary>
     Public Sub New(ByVal vstrCaption As String, ByVal venmBorder As enmBorderStyle, _
      Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.Regular, _
-     Optional ByVal vstrTag As String = "<vstrCaption>")
+     Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION)
 
         MyBase.New(vstrCaption, venmBorder, venmCompaction, enmPositionSet.LeftMiddle, vstrTag)
 

@@ -13,14 +13,14 @@ Public Class clsDataBlockListIcon : Inherits clsDataBlockList
     '       venmIcon: icon shown beside the list (none if Undefined)
     '       vstrTag: vstrCaption: same as caption (not null version)
     Public Sub New(ByVal vstrCaption As String, ByVal venmIcon As enmLib)
-        MyBase.New(vstrCaption, enmBorderStyle.Rectangular, enmCompactionSet.Regular, enmPositionSet.LeftUpper, "<vstrCaption>")
+        MyBase.New(vstrCaption, enmBorderStyle.Rectangular, enmCompactionSet.Regular, enmPositionSet.LeftUpper, gstrDEFAULT_TO_CAPTION)
         Me.CommonNew(vstrCaption, enmBorderStyle.Rectangular, enmCompactionSet.Regular, venmIcon, vstrCaption)
     End Sub
     Public Sub New(ByVal vstrCaption As String, ByVal venmBorder As enmBorderStyle, _
-        Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.Regular, Optional ByVal venmIcon As enmLib = enmLib.Undefined, Optional ByVal vstrTag As String = "<vstrCaption>")
+        Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.Regular, Optional ByVal venmIcon As enmLib = enmLib.Undefined, Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION)
         ' The base always receives "<vstrCaption>", so the block's tag is its caption whatever
         ' vstrTag holds.
-        MyBase.New(vstrCaption, venmBorder, venmCompaction, enmPositionSet.LeftUpper, "<vstrCaption>")
+        MyBase.New(vstrCaption, venmBorder, venmCompaction, enmPositionSet.LeftUpper, gstrDEFAULT_TO_CAPTION)
         Me.CommonNew(vstrCaption, venmBorder, venmCompaction, venmIcon, vstrTag)
     End Sub
     Private Sub CommonNew(ByVal vstrCaption As String, ByVal venmBorder As enmBorderStyle, ByVal venmCompaction As enmCompactionSet, ByVal venmIcon As enmLib, ByVal vstrTag As String)

@@ -33,7 +33,7 @@ Public Class clsDataButton
 
     Public Sub New(ByVal vstrCaption As String)
         MyBase.New(vstrCaption, vstrCaption, Nothing, enmDataBindingType.UserBinding)
-        CommonNew(strCaption, False, strTag, 8, 1, Nothing, Nothing, enmButton.WindowsButton)
+        CommonNew(strCaption, False, strTag, gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON, Nothing, Nothing, enmButton.WindowsButton)
     End Sub
 
 
@@ -41,12 +41,12 @@ Public Class clsDataButton
     ''' "&lt;vstrCaption&gt;" marks that no tag was given, and CommonNew then uses the caption.
     ''' MyBase.New still receives the marker text before strTag is overwritten.
     ''' </summary>
-    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vintDataWidth As Integer = 8, Optional ByVal vintDataHeight As Integer = 1, Optional ByVal vobjCommandData As clsDataControl = Nothing, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
+    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal vintDataWidth As Integer = gintDEFAULT_DATA_WIDTH_BUTTON, Optional ByVal vintDataHeight As Integer = gintDEFAULT_DATA_HEIGHT_BUTTON, Optional ByVal vobjCommandData As clsDataControl = Nothing, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
         MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
         CommonNew(strCaption, vblnAddPad, strTag, vintDataWidth, vintDataHeight, Nothing, vobjCommandData, venmVisualType)
     End Sub
 
-    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, Optional ByVal vintDataWidth As Integer = 8, Optional ByVal vintDataHeight As Integer = 1, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
+    Public Sub New(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, Optional ByVal vintDataWidth As Integer = gintDEFAULT_DATA_WIDTH_BUTTON, Optional ByVal vintDataHeight As Integer = gintDEFAULT_DATA_HEIGHT_BUTTON, Optional ByVal venmVisualType As enmButton = enmButton.WindowsButton)
         MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
         CommonNew(strCaption, vblnAddPad, strTag, vintDataWidth, vintDataHeight, vdlgHandler, Nothing, venmVisualType)
     End Sub
@@ -66,7 +66,7 @@ Public Class clsDataButton
 
     Private Sub CommonNew(ByVal vstrCaption As String, ByVal vblnAddPad As Boolean, ByVal vstrTag As String, ByVal vintDataWidth As Integer, ByVal vintDataHeight As Integer, ByVal vdlgHandler As clsDataControl.evtCommandClickedEventHandler, ByVal vobjCommandData As clsDataControl, ByVal venmVisualType As enmButton)
         Try
-            If vstrTag = "<vstrCaption>" Then
+            If vstrTag = gstrDEFAULT_TO_CAPTION Then
                 vstrTag = vstrCaption
             End If
             strTag = vstrTag
@@ -83,14 +83,14 @@ Public Class clsDataButton
                 objValue = strCaption
                 sglDataWidth = vintDataWidth
                 sglDataHeight = vintDataHeight
-                sglDataWidthMax = 200
-                sglDataHeightMax = 20
+                sglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_BUTTON
+                sglDataHeightMax = gintDEFAULT_DATA_HEIGHT_MAX_BUTTON
             End If
             If vblnAddPad = True Then
-                ctlVisual.intLeftPad = 10
-                ctlVisual.intRightPad = 0
-                ctlVisual.intTopPad = 10
-                ctlVisual.intBottomPad = 0
+                ctlVisual.intLeftPad = gintBUTTON_PAD_LEFT
+                ctlVisual.intRightPad = gintBUTTON_PAD_RIGHT
+                ctlVisual.intTopPad = gintBUTTON_PAD_TOP
+                ctlVisual.intBottomPad = gintBUTTON_PAD_BOTTOM
             End If
 
             If vdlgHandler IsNot Nothing Then

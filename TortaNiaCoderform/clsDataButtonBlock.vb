@@ -57,7 +57,7 @@ Public Class clsDataButtonBlock
 	End Sub
 
 
-    Public Sub New(ByVal venmButtonBlock As enmButtonTypes, ByVal venmDirection As enmDirectionSet, ByVal venmCompaction As enmCompactionSet, Optional ByVal vstrCaption As String = "", Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal venmBorder As enmBorderStyle = enmBorderStyle.Rectangular)
+    Public Sub New(ByVal venmButtonBlock As enmButtonTypes, ByVal venmDirection As enmDirectionSet, ByVal venmCompaction As enmCompactionSet, Optional ByVal vstrCaption As String = "", Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal venmBorder As enmBorderStyle = enmBorderStyle.Rectangular)
 		MyBase.New(vstrCaption:=vstrCaption, venmBorder:=venmBorder, venmCompaction:=venmCompaction, vstrTag:=vstrTag)
         Call CommonNew(venmButtonBlock, venmDirection, venmCompaction, vstrCaption, vstrTag, venmBorder)
     End Sub
@@ -67,7 +67,7 @@ Public Class clsDataButtonBlock
 		Call CommonCSVNew(vstrButtons, enmDirectionSet.DefaultDirection, enmCompactionSet.DefaultCompaction, vstrCaption:="", vstrTag:="", venmBorder:=enmBorderStyle.Rectangular, vstrDelimiter:=",")
 	End Sub
 
-	Public Sub New(ByVal vstrButtons As String, ByVal venmDirection As enmDirectionSet, Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.DefaultCompaction, Optional ByVal vstrCaption As String = "", Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal venmBorder As enmBorderStyle = enmBorderStyle.None, Optional ByVal vstrDelimiter As String = ",")
+	Public Sub New(ByVal vstrButtons As String, ByVal venmDirection As enmDirectionSet, Optional ByVal venmCompaction As enmCompactionSet = enmCompactionSet.DefaultCompaction, Optional ByVal vstrCaption As String = "", Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal venmBorder As enmBorderStyle = enmBorderStyle.None, Optional ByVal vstrDelimiter As String = ",")
 		MyBase.New(vstrCaption:=vstrCaption, venmBorder:=venmBorder, venmCompaction:=venmCompaction, vstrTag:=vstrTag)
 		Call CommonCSVNew(vstrButtons, venmDirection, venmCompaction, vstrCaption, vstrTag, venmBorder, vstrDelimiter)
 	End Sub
@@ -76,10 +76,10 @@ Public Class clsDataButtonBlock
     ''' The caption doubles as the tag. The button is 8 wide and 1 high.
     ''' </summary>
     Public Function objAddDataButton(ByVal vstrCaption As String) As clsDataButton
-        Return objAddDataButton(vstrCaption, vstrCaption, 8, 1)
+        Return objAddDataButton(vstrCaption, vstrCaption, gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON)
     End Function
 
-    Public Function objAddDataButton(ByVal vstrCaption As String, ByVal vstrTag As String, Optional ByVal vintWidth As Integer = 8, Optional ByVal vintheight As Integer = 1) As clsDataButton
+    Public Function objAddDataButton(ByVal vstrCaption As String, ByVal vstrTag As String, Optional ByVal vintWidth As Integer = gintDEFAULT_DATA_WIDTH_BUTTON, Optional ByVal vintheight As Integer = gintDEFAULT_DATA_HEIGHT_BUTTON) As clsDataButton
         Try
             Dim objDataButton As New clsDataButton(vstrCaption, False, vstrTag, vintWidth, vintheight, Nothing, enmButton.WindowsButton)
             MyBase.AddDataControl(objDataButton)
@@ -132,7 +132,7 @@ Public Class clsDataButtonBlock
 				' Tags are the block's tag plus the zero-based position. For example, tag "Nav"
 				' with "Prev,Next" gives "Nav0" and "Nav1".
 				strButtonTag = Me.strTag & intButtonIndex.ToString
-				objButton = New clsDataButton(strButtonCaption, False, strButtonTag, 8, 1, Nothing, enmButton.WindowsButton)
+				objButton = New clsDataButton(strButtonCaption, False, strButtonTag, gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON, Nothing, enmButton.WindowsButton)
 				MyBase.AddDataControl(objButton)
 				intButtonIndex = intButtonIndex + 1
 			Next
@@ -154,7 +154,7 @@ Public Class clsDataButtonBlock
 					'Don't construct-just return nothing.
 
 				Case enmButtonTypes.OK, enmButtonTypes.OKReturn
-					mobjButtonOK = New clsDataButton(strRes("OK", "", "", ""), False, "OK", 8, 1, Nothing, enmButton.WindowsButton)
+					mobjButtonOK = New clsDataButton(strRes("OK", "", "", ""), False, "OK", gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON, Nothing, enmButton.WindowsButton)
 					MyBase.AddDataControl(mobjButtonOK)
 					' Padding is set only when the block holds a single button. The two-button
 					' case keeps the default padding.
@@ -163,7 +163,7 @@ Public Class clsDataButtonBlock
 					mobjButtonOK.ctlVisual.intTopPad = 10
 
 				Case enmButtonTypes.Cancel, enmButtonTypes.CancelEscape
-					mobjButtonCancel = New clsDataButton(strRes("Cancel", "", "", ""), False, "Cancel", 8, 1, Nothing, enmButton.WindowsButton)
+					mobjButtonCancel = New clsDataButton(strRes("Cancel", "", "", ""), False, "Cancel", gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON, Nothing, enmButton.WindowsButton)
 					MyBase.AddDataControl(mobjButtonCancel)
 					mobjButtonCancel.ctlVisual.intRightPad = 10
 					mobjButtonCancel.ctlVisual.intBottomPad = 0
@@ -172,8 +172,8 @@ Public Class clsDataButtonBlock
 
 				Case enmButtonTypes.OKCancel, enmButtonTypes.OKReturnCancel, enmButtonTypes.OKCancelEscape, enmButtonTypes.OKReturnCancelEscape
 
-					mobjButtonCancel = New clsDataButton(strRes("Cancel", "", "", ""), False, "Cancel", 8, 1, Nothing, enmButton.WindowsButton)
-					mobjButtonOK = New clsDataButton(strRes("OK", "", "", ""), False, "OK", 8, 1, Nothing, enmButton.WindowsButton)
+					mobjButtonCancel = New clsDataButton(strRes("Cancel", "", "", ""), False, "Cancel", gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON, Nothing, enmButton.WindowsButton)
+					mobjButtonOK = New clsDataButton(strRes("OK", "", "", ""), False, "OK", gintDEFAULT_DATA_WIDTH_BUTTON, gintDEFAULT_DATA_HEIGHT_BUTTON, Nothing, enmButton.WindowsButton)
 					MyBase.AddDataControl(mobjButtonCancel)
 					MyBase.AddDataControl(mobjButtonOK)
 			End Select

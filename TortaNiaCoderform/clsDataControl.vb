@@ -861,7 +861,7 @@ Public MustInherit Class clsDataControl
         Dim strMenuItem As String
 
         Try
-            objTopMenu = objAddDataMenu(vstrCaption, "<vstrCaption>", venmMenuSiting)
+            objTopMenu = objAddDataMenu(vstrCaption, gstrDEFAULT_TO_CAPTION, venmMenuSiting)
 
             ' Items are split on vstrDelimiter and trimmed, and each item's text is also its tag.
             ' For example, "Yes, No ,Maybe" gives Yes, No and Maybe. Empty input or doubled

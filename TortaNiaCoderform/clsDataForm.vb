@@ -70,7 +70,7 @@ Public Class clsDataForm
 		Call CommonNew(vstrCaption, venmFormStyle, venmButtonBlock, venmCompaction:=enmCompactionSet.Compact, venmButtonPlacement:=enmPositionSet.BottomRight, vstrTag:=vstrCaption)
 	End Sub
 
-	Public Sub New(ByVal vstrCaption As String, ByVal venmFormStyle As enmFormStyle, ByVal venmButtonBlock As enmButtonTypes, ByVal venmCompaction As enmCompactionSet, Optional ByVal venmButtonPlacement As enmPositionSet = enmPositionSet.BottomRight, Optional ByVal vstrTag As String = "<vstrCaption>")
+	Public Sub New(ByVal vstrCaption As String, ByVal venmFormStyle As enmFormStyle, ByVal venmButtonBlock As enmButtonTypes, ByVal venmCompaction As enmCompactionSet, Optional ByVal venmButtonPlacement As enmPositionSet = enmPositionSet.BottomRight, Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION)
 		MyBase.New(vstrCaption:=vstrCaption, venmBorder:=enmBorderStyle.None, venmCompaction:=venmCompaction, venmLabelPosition:=enmPositionSet.LeftMiddle, vstrTag:=vstrTag)
 		Call CommonNew(vstrCaption, venmFormStyle, venmButtonBlock, venmCompaction, venmButtonPlacement, vstrTag)
 	End Sub

@@ -130,7 +130,7 @@ Public Class clsDataMenu
                 ByVal vobjCommandData As clsDataControl, _
                 ByVal venmMenuIcon As enmMenuIcon)
         Try
-            If vstrTag = "<vstrCaption>" Then vstrTag = vstrCaption
+            If vstrTag = gstrDEFAULT_TO_CAPTION Then vstrTag = vstrCaption
             Me.strTag = vstrTag
             Me.strCaption = vstrCaption
             Me.icoMenuIcon = gobjCorePod.icoIcon(venmMenuIcon)
@@ -146,7 +146,7 @@ Public Class clsDataMenu
                             Optional ByVal venmMenuIcon As enmMenuIcon = enmMenuIcon.Undefined)
         ' This form sets no command data, so its click arguments carry Nothing.
         Try
-            If vstrTag = "<vstrCaption>" Then vstrTag = vstrCaption
+            If vstrTag = gstrDEFAULT_TO_CAPTION Then vstrTag = vstrCaption
             Me.strTag = vstrTag
             Me.strCaption = vstrCaption
             Me.icoMenuIcon = gobjCorePod.icoIcon(venmMenuIcon)
@@ -161,7 +161,7 @@ Public Class clsDataMenu
                                     ByVal vobjCommandData As clsDataControl, _
                                     ByVal vintMenuIcon As Integer)
         Try
-            If vstrTag = "<vstrCaption>" Then vstrTag = vstrCaption
+            If vstrTag = gstrDEFAULT_TO_CAPTION Then vstrTag = vstrCaption
             Me.strTag = vstrTag
             Me.strCaption = vstrCaption
             If Me.mobjUserPod Is Nothing Then Throw New System.Exception(strErr(enmErrSet.ERR_USER_POD_NOT_SET, "", "")) ' MESSAGE: no access to user pod

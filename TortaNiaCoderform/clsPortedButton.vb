@@ -92,7 +92,7 @@ Friend Class clsPortedButton
             strWidest = strWidestString(mbtnButton.Text, ControlChars.Cr, intLines)
 
             '- Width
-            If CInt(Me.sglDataWidth) = -1 Then
+            If CInt(Me.sglDataWidth) = gintAUTOSIZE Then
                 ' An unset width becomes the character count of the widest line, while the
                 ' pixel width is measured from the text plus 10.
                 Me.sglDataWidth = strWidest.Length
@@ -103,7 +103,7 @@ Friend Class clsPortedButton
             If Me.sglDataWidth > Me.sglDataWidthMax Then intTotalWidth = CInt(mbtnButton.Font.SizeInPoints * 0.8 * Me.sglDataWidthMax) + 18
 
             '- Height
-            If CInt(Me.sglDataHeight) = -1 Then
+            If CInt(Me.sglDataHeight) = gintAUTOSIZE Then
                 Me.sglDataHeight = intLines
             End If
             ' A height above the maximum is clamped to it, as the width is above.

@@ -117,9 +117,9 @@ Friend Class clsPortedCombobox
 
         ' A width of -1 means the width is taken from the widest gamut entry, capped at
         ' sglDataWidthMax unless that is still -1, unset.
-        If CInt(sglDataWidth) = -1 Then
+        If CInt(sglDataWidth) = gintAUTOSIZE Then
             rstrWidestString = strWidestElement(mstrGamut, sglDataWidth)
-            If CInt(sglDataWidthMax) <> -1 AndAlso sglDataWidth > sglDataWidthMax Then
+            If CInt(sglDataWidthMax) <> gintAUTOSIZE AndAlso sglDataWidth > sglDataWidthMax Then
                 sglDataWidth = sglDataWidthMax
                 ' The measured string is cut to the cap, so a 40-character entry with a cap of
                 ' 25 is sized by its first 25 characters.

@@ -90,9 +90,9 @@ Friend MustInherit Class clsPortedControl
     ''' not set here, so it starts at 0.
     ''' </summary>
     Friend Sub New()
-        Me.sglDataHeight = -1
-        Me.sglDataWidth = -1
-        Me.sglDataWidthMax = -1
+        Me.sglDataHeight = gintAUTOSIZE
+        Me.sglDataWidth = gintAUTOSIZE
+        Me.sglDataWidthMax = gintAUTOSIZE
         merpErrorProvider = New ErrorProvider()
         ' The error icon stays still and does not blink.
         merpErrorProvider.BlinkStyle = ErrorBlinkStyle.NeverBlink

@@ -273,7 +273,7 @@ Friend Class clsPortedListView
 
             ' A height of -1 becomes one row per table row. For example, 25 rows with a
             ' maximum of 15 and a 13-pixel font give at least 15 × 15 + 16 = 241 pixels.
-            If CInt(sglDataHeight) = -1 Then
+            If CInt(sglDataHeight) = gintAUTOSIZE Then
                 sglDataHeight = vintRows
             End If
 
@@ -327,7 +327,7 @@ Friend Class clsPortedListView
 
             ' With no width in the format and an automatic data width, the column is sized to
             ' its measured name plus "_".
-            If intChars = -1 And CInt(sglDataWidth) = -1 Then
+            If intChars = -1 And CInt(sglDataWidth) = gintAUTOSIZE Then
                 Return intStringWidth(vstrField & "_", lsvListView.Font)
             End If
 

@@ -91,15 +91,15 @@ Friend MustInherit Class clsPortedListboxBase
            ' Sets the DataHeight and DataWidth values according to the gamut and the
            '  MaxDataHeight and MaxDataWidth settings.
 
-           If CInt(sglDataHeight) = -1 Then sglDataHeight = mstrGamut.GetUpperBound(0) + 1
+           If CInt(sglDataHeight) = gintAUTOSIZE Then sglDataHeight = mstrGamut.GetUpperBound(0) + 1
            ' A height of -1 becomes one row per gamut entry before this cap applies. For example,
            ' 30 entries with a maximum of 10 give 10 rows.
            If sglDataHeight > sglDataHeightMax Then sglDataHeight = sglDataHeightMax
 
-           If CInt(sglDataWidth) = -1 Then
+           If CInt(sglDataWidth) = gintAUTOSIZE Then
                rstrWidestString = strWidestElement(mstrGamut, sglDataWidth)
                ' A maximum still at -1 is unset and caps nothing.
-               If CInt(sglDataWidthMax) <> -1 AndAlso sglDataWidth > sglDataWidthMax Then
+               If CInt(sglDataWidthMax) <> gintAUTOSIZE AndAlso sglDataWidth > sglDataWidthMax Then
                    sglDataWidth = sglDataWidthMax
                    ' The measured string is cut to the capped character count, so the width
                    ' follows the cap.

@@ -118,7 +118,7 @@ Public Class clsSeparatorControl
     ''' times the font point size.
     ''' </summary>
     Public Sub New(Optional ByVal vstrCaption As String = strEMPTY, Optional ByVal vsglDataWidth As Single = _
-    -1)
+    gintAUTOSIZE)
 
         Try
 
@@ -164,7 +164,7 @@ Public Class clsSeparatorControl
 
             ' CInt rounds, so any value that rounds to -1, such as -1.2, also selects caption
             ' sizing.
-            If CInt(sglDataWidth) = -1 Then
+            If CInt(sglDataWidth) = gintAUTOSIZE Then
                 Me.Width = CInt(sizfStringAsControl.Width)
             Else
                 ' Example: a data width of 54 gives 8.25 × 0.7 × 54 ≈ 311.9, which rounds to 312

@@ -46,7 +46,7 @@ Partial Public Class clsUDBitmap
     ''' The tag is the literal "&lt;vstrCaption&gt;" and the visual type is Bitmap.
     ''' </summary>
     Public Sub New(ByVal venmImage As enmLib, ByVal vstrCaption As String)
-        Me.New(venmImage, vstrCaption, "<vstrCaption>", enmImage.Bitmap)
+        Me.New(venmImage, vstrCaption, gstrDEFAULT_TO_CAPTION, enmImage.Bitmap)
     End Sub
 
     Public Sub New(ByVal venmImage As enmLib, ByVal vstrCaption As String,
@@ -74,7 +74,7 @@ Partial Public Class clsUDBitmap
     End Sub
 
     Public Sub New(ByVal vintImage As Integer, ByVal vobjUserPod As IPod,
-       ByVal vstrCaption As String, Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal venmVisualType As enmImage = enmImage.Bitmap)
+       ByVal vstrCaption As String, Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal venmVisualType As enmImage = enmImage.Bitmap)
         MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
         Try
             blnDontCount = True
@@ -97,11 +97,11 @@ Partial Public Class clsUDBitmap
 
     Public Sub New(ByVal vbmpBitmap As Bitmap)
         ' The caption is empty and the tag is the literal "<vstrCaption>".
-        Me.New(vbmpBitmap, "", "<vstrCaption>", enmImage.Bitmap)
+        Me.New(vbmpBitmap, "", gstrDEFAULT_TO_CAPTION, enmImage.Bitmap)
     End Sub
 
     Public Sub New(ByVal vbmpBitmap As Bitmap, ByVal vstrCaption As String,
-        Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal venmVisualType As enmImage = enmImage.Bitmap)
+        Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal venmVisualType As enmImage = enmImage.Bitmap)
         MyBase.New(vstrTag, vstrCaption, Nothing, enmDataBindingType.UserBinding)
         Try
             blnDontCount = True

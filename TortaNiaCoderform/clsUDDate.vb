@@ -49,7 +49,7 @@ Public Class clsUDDate
         ByVal venmVisualType As enmDate)
         Try
             'if default set to today.
-            If vdtmInitialValue = #1/1/1900# Then
+            If vdtmInitialValue = gdatMIN_DATE Then
                 vdtmInitialValue = Today
             End If
             Select Case venmVisualType

@@ -46,7 +46,7 @@ Public Class clsUDFloat
     End Sub
 
     Public Sub New(ByVal vstrCaption As String, ByVal vdblInitialData As Double, _
-      Optional ByVal vstrTag As String = "<vstrCaption>", _
+      Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, _
         Optional ByVal venmVisualType As enmFloat = enmFloat.FloatTextbox)
         'specific, note constant width and constant height chosen
         MyBase.New(vstrTag, vstrCaption, vdblInitialData, enmDataBindingType.UserBinding)
@@ -70,8 +70,8 @@ Public Class clsUDFloat
             'note set in sub
             If venmVisualType <> enmVisualType.VisualCustom Then
                 ' The same width of 4 and maximum of 8 as clsUDInteger.
-                sglDataWidth = 4
-                sglDataWidthMax = 8
+                sglDataWidth = gintDEFAULT_DATA_WIDTH_INTEGER
+                sglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_INTEGER
             End If
             'note set in mtypeBase
         Catch ex As Exception

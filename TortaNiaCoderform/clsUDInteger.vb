@@ -92,8 +92,8 @@ Public Class clsUDInteger
             If venmVisualType <> enmVisualType.VisualCustom Then
                 ' The starting width is 4 and the maximum is 8, in the same units the base uses
                 ' for sglDataWidth.
-                sglDataWidth = 4
-                sglDataWidthMax = 8
+                sglDataWidth = gintDEFAULT_DATA_WIDTH_INTEGER
+                sglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_INTEGER
             End If
             'note set in mbasType
         Catch ex As Exception

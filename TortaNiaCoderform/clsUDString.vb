@@ -41,9 +41,9 @@ Partial Public Class clsUDString
     Public Sub New(ByVal vstrCaption As String, ByVal venmVisualType As enmString)
         ' The caption is also the initial data. The tag is the literal "<vstrCaption>", which the
         ' base receives as it stands.
-        MyBase.New("<vstrCaption>", vstrCaption, vstrCaption, enmDataBindingType.UserBinding)
+        MyBase.New(gstrDEFAULT_TO_CAPTION, vstrCaption, vstrCaption, enmDataBindingType.UserBinding)
         'common processes
-        CommonNew(vstrCaption, vstrCaption, "<vstrCaption>", -2, -2, venmVisualType)
+        CommonNew(vstrCaption, vstrCaption, gstrDEFAULT_TO_CAPTION, gintDEFAULT, gintDEFAULT, venmVisualType)
     End Sub
 
     ''' <summary>
@@ -51,8 +51,8 @@ Partial Public Class clsUDString
     ''' default.
     ''' </summary>
     Public Sub New(Optional ByVal vstrCaption As String = "", Optional ByVal vstrInitialData As String = "", _
-        Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vsglDataWidth As Single = -2, _
-        Optional ByVal vsglDataWidthMax As Single = -2, Optional ByVal venmVisualType As enmString = enmString.Textbox)
+        Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal vsglDataWidth As Single = gintDEFAULT, _
+        Optional ByVal vsglDataWidthMax As Single = gintDEFAULT, Optional ByVal venmVisualType As enmString = enmString.Textbox)
         MyBase.New(vstrTag, vstrCaption, vstrInitialData, enmDataBindingType.UserBinding)
         'common processes
         CommonNew(vstrCaption, vstrInitialData, vstrTag, vsglDataWidth, vsglDataWidthMax, venmVisualType)
@@ -69,7 +69,7 @@ Partial Public Class clsUDString
                 Case enmString.Label
                     objPortedStringControl = New clsPortedLabel(vstrInitialData)
                 Case enmString.LabelSeparator
-                    objPortedStringControl = New clsSeparatorControl(vstrCaption, -1)
+                    objPortedStringControl = New clsSeparatorControl(vstrCaption, gintAUTOSIZE)
                 Case enmString.LabelGradient
                     objPortedStringControl = New clsGradientLabelControl(vstrCaption, -1, 20)
                 Case enmString.Textbox
@@ -82,26 +82,26 @@ Partial Public Class clsUDString
                 ' Labels size themselves. A width of -2 becomes -1, and any other width is kept.
                 Case enmString.Label, enmString.LabelSeparator
                     'use local width if -2
-                    If CInt(vsglDataWidth) = -2 Then
-                        vsglDataWidth = -1
+                    If CInt(vsglDataWidth) = gintDEFAULT Then
+                        vsglDataWidth = gintAUTOSIZE
                     End If
                     sglDataWidth = vsglDataWidth
-                    sglDataHeight = -1
+                    sglDataHeight = gintAUTOSIZE
                 Case enmString.Custom
                     'do nothing
                 Case Else
                     'for common entry types
                     'use field default if local
-                    If CInt(vsglDataWidth) = -2 Then
-                        vsglDataWidth = 30
+                    If CInt(vsglDataWidth) = gintDEFAULT Then
+                        vsglDataWidth = gintDEFAULT_DATA_WIDTH_TEXTBOX
                     End If
-                    If CInt(vsglDataWidthMax) = -2 Then
-                        vsglDataWidthMax = 30
+                    If CInt(vsglDataWidthMax) = gintDEFAULT Then
+                        vsglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_TEXTBOX
                     End If
                     sglDataWidth = vsglDataWidth
                     sglDataWidthMax = vsglDataWidthMax
                     ' Entry fields are held to one line.
-                    sglDataHeightMax = 1
+                    sglDataHeightMax = gintDEFAULT_DATA_HEIGHT_MAX_TEXTBOX
             End Select
         Catch ex As Exception
             Throw

@@ -94,7 +94,7 @@ Partial Public Class clsUDStringList
     ''' vstrList is comma-separated. vintData is the index of the one item selected at the start.
     ''' </summary>
     Public Sub New(ByVal vstrCaption As String, ByVal vstrList As String, _
-        Optional ByVal vintData As Integer = 0, Optional ByVal vstrTag As String = "<vstrCaption>", _
+        Optional ByVal vintData As Integer = 0, Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, _
         Optional ByVal venmVisualType As enmStringList = enmStringList.ListBox)
         MyBase.New(vstrTag, vstrCaption, 0, enmDataBindingType.UserBinding)
         'common processes
@@ -106,7 +106,7 @@ Partial Public Class clsUDStringList
     ''' without splitting it.
     ''' </summary>
     Public Sub New(ByVal vstrCaption As String, ByRef rastrList() As String, _
-        Optional ByVal vintData As Integer = 0, Optional ByVal vstrTag As String = "<vstrCaption>", _
+        Optional ByVal vintData As Integer = 0, Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, _
         Optional ByVal venmVisualType As enmStringList = enmStringList.ListBox)
         MyBase.New(vstrTag, vstrCaption, 0, enmDataBindingType.UserBinding)
         Dim aintData(0) As Integer
@@ -128,7 +128,7 @@ Partial Public Class clsUDStringList
     ''' </summary>
     Public Sub New(ByVal vstrCaption As String, ByRef rastrList() As String, _
         ByVal vaintData() As Integer, _
-        Optional ByVal vstrTag As String = "<vstrCaption>", _
+        Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, _
         Optional ByVal venmVisualType As enmStringList = enmStringList.ListBoxMultiSelect)
         'common processes
         MyBase.New(vstrTag, vstrCaption, vaintData, enmDataBindingType.UserBinding)
@@ -195,10 +195,10 @@ Partial Public Class clsUDStringList
             ' All built-in list types share these sizes: width and height of -1, maximum width 100
             ' and maximum height 20.
             If venmVisualType <> enmStringList.Custom Then
-                sglDataHeight = -1
-                sglDataWidthMax = 100
-                sglDataWidth = -1
-                sglDataHeightMax = 20
+                sglDataHeight = gintAUTOSIZE
+                sglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_LISTBOX
+                sglDataWidth = gintAUTOSIZE
+                sglDataHeightMax = gintDEFAULT_DATA_HEIGHT_MAX_LISTBOX
             End If
         Catch ex As Exception
             Throw

@@ -140,7 +140,7 @@ Public MustInherit Class clsUDType
 		Try
 			' The "<vstrCaption>" marker makes the tag the caption as passed, before strUntag is
 			' applied to the displayed caption.
-			If vstrTag = "<vstrCaption>" Then vstrTag = vstrCaption
+			If vstrTag = gstrDEFAULT_TO_CAPTION Then vstrTag = vstrCaption
 			Me.strTag = vstrTag
 			Me.strCaption = strUntag(vstrCaption)
 			Me.enmDataBinding = venmDataBinding

@@ -13,7 +13,7 @@ Partial Public Class clsUDViewSet
     ''' For Custom no control is built, and objGamut then has no control to read or write.
     ''' </summary>
     Public Sub New(ByVal vstrCaption As String, ByVal vdtaTable As DataTable, _
-        Optional ByVal vstrTag As String = "<vstrCaption>", Optional ByVal vstrFormat As String = "", _
+        Optional ByVal vstrTag As String = gstrDEFAULT_TO_CAPTION, Optional ByVal vstrFormat As String = "", _
         Optional ByVal venmVisualType As enmViewSet = enmViewSet.ListView)
         'common to all
         MyBase.New(vstrTag, vstrCaption, New Integer() {}, enmDataBindingType.UserBinding)
@@ -28,10 +28,10 @@ Partial Public Class clsUDViewSet
             ' This skips the Custom case, where objPortedTableControl was never assigned.
             If venmVisualType <> enmViewSet.Custom Then
                 objPortedTableControl.dtaGamut = vdtaTable
-                objPortedTableControl.sglDataWidth = -1
-                objPortedTableControl.sglDataHeight = -1
-                objPortedTableControl.sglDataWidthMax = 200
-                objPortedTableControl.sglDataHeightMax = 20
+                objPortedTableControl.sglDataWidth = gintAUTOSIZE
+                objPortedTableControl.sglDataHeight = gintAUTOSIZE
+                objPortedTableControl.sglDataWidthMax = gintDEFAULT_DATA_WIDTH_MAX_VIEWSET
+                objPortedTableControl.sglDataHeightMax = gintDEFAULT_DATA_HEIGHT_MAX_VIEWSET
             End If
         Catch ex As Exception
             Throw

@@ -22,8 +22,7 @@ Public Class clsVisualBlock
   End Property
 
   ''' <summary>
-  ''' Margins start at zero and the grid step at 100, the same step as gintGRID_WIDTH and
-  ''' gintGRID_HEIGHT.
+  ''' Margins start at zero and the grid step at gintGRID_WIDTH and gintGRID_HEIGHT.
   ''' </summary>
   Friend Sub New(ByVal vobjDataBlock As clsDataBlock, ByVal venmBorder As enmBorderStyle)
 
@@ -36,8 +35,8 @@ Public Class clsVisualBlock
       intBottomMargin = 0
       intLeftMargin = 0
       intRightMargin = 0
-      intGridWidth = 100
-      intGridHeight = 100
+      intGridWidth = gintGRID_WIDTH
+      intGridHeight = gintGRID_HEIGHT
 
     Catch ex As Exception
       Throw
@@ -78,7 +77,7 @@ Public Class clsVisualBlock
         ' while Left stays under 1000. Top 2 and Left 35 give 2535. Indices already at 500 or
         ' above are kept.
         For Each ctlControl In actlControls
-          If ctlControl.TabIndex < 500 Then ctlControl.TabIndex = 500 + (ctlControl.Top * 1000) + ctlControl.Left
+          If ctlControl.TabIndex < gintTAB_INDEX_BASE Then ctlControl.TabIndex = gintTAB_INDEX_BASE + (ctlControl.Top * 1000) + ctlControl.Left
         Next
 
         uscContainer.Width = bndPacked.intWidth

@@ -122,7 +122,7 @@ Public MustInherit Class clsVisualContainer : Inherits clsVisual
 					Me.ctlWindowsControl.Controls.Add(mctlInnerContainer)
 				Case enmBorderStyle.TitleBar
 					panCurrent = New Panel
-					mctlSep = New clsSeparatorControl(vstrCaption, -1)
+					mctlSep = New clsSeparatorControl(vstrCaption, gintAUTOSIZE)
 					panCurrent.Controls.Add(mctlSep.ctlGenerateControl())
 					Me.ctlWindowsControl = panCurrent
 				Case enmBorderStyle.GradientBar

@@ -11,10 +11,10 @@ Public Class clsVisualLeaves : Inherits clsVisualContainer
 	Friend Sub New(ByVal vobjDataLeaves As clsDataLeaves)
 		MyBase.New(enmBorderStyle.None, vobjDataLeaves.strCaption)
 		Try
-			Me.intTopMargin = 0
-			Me.intBottomMargin = 0
-			Me.intLeftMargin = 5
-			Me.intRightMargin = 5
+			Me.intTopMargin = gintTOP_MARGIN_PAGE
+			Me.intBottomMargin = gintBOTTOM_MARGIN_PAGE
+			Me.intLeftMargin = gintLEFT_MARGIN_PAGE
+			Me.intRightMargin = gintRIGHT_MARGIN_PAGE
 			Me.mobjDataLeaves = vobjDataLeaves
 		Catch expError As Exception
 			Throw
