@@ -1,4 +1,4 @@
-''' <summary>Jobs J6-J10, J15, J17: fields, string lists, table, core blocks, constraints, layout, dialogs.</summary>
+''' <summary>Fields, string lists, table, core blocks, constraints, layout, address lines and dialogs.</summary>
 Public Class FieldTests
     Inherits clsFormTestBase
 
@@ -15,7 +15,7 @@ Public Class FieldTests
         Return vctlBox.Width >= ctlProbe.PreferredSize.Width
     End Function
 
-    ' J6
+    ' Typed fields
     <Fact>
     Public Sub TypedFieldsShowLabelsAndCarryValues()
         Dim objForm As New clsDataForm("Person")
@@ -61,7 +61,7 @@ Public Class FieldTests
         Assert.Equal(strErr(enmErrSet.ERR_NOT_IMPLEMENTED_INTEGER, "Name", ""), Assert.Throws(Of InvalidOperationException)(Function() objName.intValue).Message)
     End Sub
 
-    ' J7
+    ' String lists
     <Fact>
     Public Sub StringListsReadAndWriteTheSelection()
         Dim objForm As New clsDataForm("Lists")
@@ -120,7 +120,7 @@ Public Class FieldTests
         Return dtaTable
     End Function
 
-    ' J8
+    ' Table
     <Fact>
     Public Sub TableShowsRowsAndReadsTheSelection()
         Dim objForm As New clsDataForm("Table")
@@ -150,7 +150,7 @@ Public Class FieldTests
         Assert.Equal(strErr(enmErrSet.ERR_CAST, "People", ""), Assert.Throws(Of InvalidOperationException)(Sub() objTable.objGamut = "x").Message)
     End Sub
 
-    ' J9
+    ' Core blocks
     <Fact>
     Public Sub CoreBlocksCarryMaskChoiceAndTexts()
         Dim objForm As New clsDataForm("Blocks")
@@ -179,7 +179,7 @@ Public Class FieldTests
         Assert.Equal(strErr(enmErrSet.ERR_TAG_EXISTS, "M"), Assert.Throws(Of ArgumentException)(Sub() objSizes.AddChoice("M")).Message)
     End Sub
 
-    ' J10
+    ' Constraints
     <Fact>
     Public Sub ConstraintsPassFailAndFillTheirMessages()
         Dim objNumber As New clsConstraintNumeric(1, 10)
@@ -242,7 +242,7 @@ Public Class FieldTests
         Assert.Equal("Enter a date from " & Today.ToString("D") & " on.", objAfter.strMessage)
     End Sub
 
-    ' J15
+    ' Layout
     <Fact>
     Public Sub LayoutPlacesLeavesFixedAndLocatedControls()
         Dim objForm As New clsDataForm("Layout")
@@ -363,7 +363,7 @@ Public Class FieldTests
         Assert.Equal(New Point(aintX(vintAcross + 1), aintY(vintDown + 1)), lblName.Location)
     End Sub
 
-    ' J20
+    ' Address lines
     <Fact>
     Public Sub AddressLinesGetLabelWidthAndPatternDuty()
         Dim objForm As New clsDataForm("Address")
@@ -400,7 +400,7 @@ Public Class FieldTests
         Assert.Equal("1 High St|SW1A 1AA|1 (555) 123-4567", objForm("Street") & "|" & objForm("Postcode") & "|" & objForm("Phone"))
     End Sub
 
-    ' J17
+    ' Dialogs
     <Fact>
     Public Sub DialogsShowTheirTextsAndButtons()
         Dim objAbout As New clsAboutForm("CoderForm Pods", "About Pods", GetType(clsDataForm).Assembly)

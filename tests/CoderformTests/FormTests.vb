@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>Jobs J5 (data form), J11 (duties) and J12 (events).</summary>
+''' <summary>The data form, its duties and its events.</summary>
 Public Class FormTests
     Inherits clsFormTestBase
 
@@ -26,7 +26,7 @@ Public Class FormTests
                                                       End Function)
     End Function
 
-    ' ---- J5 Data form ----
+    ' ---- Data form ----
 
     <Fact>
     Public Sub ReadmeFormClosesOnOkWithValuesBound()
@@ -72,7 +72,7 @@ Public Class FormTests
         Assert.Equal({True}, lstClosed)
     End Sub
 
-    ' ---- J11 Duties ----
+    ' ---- Duties ----
 
     <Fact>
     Public Sub DutiesActOnChangeAndKeepFormOpenOnBadOk()
@@ -167,7 +167,7 @@ Public Class FormTests
                           End Sub)
     End Sub
 
-    ' ---- J12 Events ----
+    ' ---- Events ----
 
     Private Class clsEventForm
         Inherits clsDataForm

@@ -1,4 +1,4 @@
-''' <summary>Jobs J13 and J14: menus and buttons.</summary>
+''' <summary>Menus and buttons.</summary>
 Public Class MenuButtonTests
     Inherits clsFormTestBase
 

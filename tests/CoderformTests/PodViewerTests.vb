@@ -1,7 +1,7 @@
 Imports PodViewer
 
 ''' <summary>
-''' Jobs J1, J2 and J3: PodViewer started through its own Sub Main, driven through its menus.
+''' PodViewer started through its own Sub Main, driven through its menus.
 ''' </summary>
 Public Class PodViewerTests
     Inherits clsFormTestBase

@@ -1,4 +1,4 @@
-''' <summary>Jobs J4, J16 and J18: the form manager, the core pod and the resource texts.</summary>
+''' <summary>The form manager, the core pod and the resource texts.</summary>
 Public Class ResourceTests
     Inherits clsFormTestBase
 
