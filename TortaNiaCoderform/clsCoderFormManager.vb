@@ -24,11 +24,7 @@ Public Class clsCoderFormManager : Implements IDisposable
 
     Public ReadOnly Property objCorePod() As IPod
         Get
-#If DEBUG Then
             Return gobjCorePod
-#Else
-            Return gobjCorePod
-#End If
         End Get
     End Property
 
