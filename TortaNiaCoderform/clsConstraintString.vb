@@ -45,14 +45,10 @@ Public Class clsConstraintString
             Select Case venmConstraintType
                 Case enmCONSTRAINT_STRING.TELEPHONE_INTL
                     strMessage = strRes("MSG_CONSTRAINT_TELEPHONE_INTL")
-                    ' Optional leading +, then at least five digits, spaces or parentheses, with
-                    ' surrounding spaces allowed.
                     mstrPattern = gstrREGEX_TELEPHONE_INTL
 
                 Case enmCONSTRAINT_STRING.TELEPHONE_US
                     strMessage = strRes("MSG_CONSTRAINT_TELEPHONE_US")
-                    ' Optional leading 1, an area code with or without parentheses, and dashes or
-                    ' spaces as separators, e.g. "(555) 123-4567".
                     mstrPattern = gstrREGEX_TELEPHONE_US
 
                 Case enmCONSTRAINT_STRING.EMAIL_WEAK
@@ -65,12 +61,10 @@ Public Class clsConstraintString
 
                 Case enmCONSTRAINT_STRING.POSTCODE_UK
                     strMessage = strRes("MSG_CONSTRAINT_POSTCODE_UK")
-                    ' Matching is case-sensitive, so postcodes must be in upper case.
                     mstrPattern = gstrREGEX_POSTCODE_UK
 
                 Case enmCONSTRAINT_STRING.ALPHA
                     strMessage = strRes("MSG_CONSTRAINT_ALPHA")
-                    ' The * quantifier lets an empty string pass.
                     mstrPattern = gstrREGEX_ALPHA
 
                 Case enmCONSTRAINT_STRING.NUMERIC
@@ -87,12 +81,10 @@ Public Class clsConstraintString
 
                 Case enmCONSTRAINT_STRING.USERNAME_WEAK
                     strMessage = strRes("MSG_CONSTRAINT_USERNAME_WEAK")
-                    ' Between 6 and 16 ASCII letters; digits and other characters fail.
                     mstrPattern = gstrREGEX_USERNAME_WEAK
 
                 Case enmCONSTRAINT_STRING.PASSWORD_WEAK
                     strMessage = strRes("MSG_CONSTRAINT_PASSWORD_WEAK")
-                    ' Between 6 and 16 characters, none of them whitespace.
                     mstrPattern = gstrREGEX_PASSWORD_WEAK
 
                 Case enmCONSTRAINT_STRING.URL

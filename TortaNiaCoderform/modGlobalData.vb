@@ -91,6 +91,9 @@ Friend Module modGlobalData
   ''' Uppercase letters only; the space before the final three characters is optional.
   ''' </summary>
   Friend Const gstrREGEX_POSTCODE_UK As String = "^(([A-Z]{1,2}\d{1,2})|([A-Z]{1,2}\d[A-Z]))\s?\d[ABDEFGHJLNPQRSTUWXYZ]{2}$"
+  ''' <summary>
+  ''' The * quantifier lets an empty string pass.
+  ''' </summary>
   Friend Const gstrREGEX_ALPHA As String = "^[a-zA-Z ]*$"
   Friend Const gstrREGEX_NUMERIC As String = "^([+-]{0,1}[\d]*\.{0,1}[\d]+)*$"
   Friend Const gstrREGEX_ALPHANUMERIC As String = "^\w+$"
